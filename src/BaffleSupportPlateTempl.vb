@@ -1,0 +1,182 @@
+Imports DORLAZATemplate1.DORLAZAExchanger
+
+''' <summary>
+''' Template for the BaffleSupportPlate group. The five item keys added here are the names
+''' BaffleSupportPlate looks up after MakeFromTemplate, so renaming one here breaks that lookup.
+''' </summary>
+Public Class BaffleSupportPlateTempl
+
+   Implements _IDataGroupTemplate
+
+   Const sName As String = "BaffleSupportPlate"
+
+   Dim m_intGrp As IDataGroupTemplate
+
+
+   ''' <summary>
+   ''' Runs once, from New, and builds the inner template that every other member forwards to.
+   ''' </summary>
+   Private Sub Class_Initialize_Renamed()
+
+      Dim intDef As IDataItemDef
+      Dim intDefs As IEnumerationList
+
+      ' Must exist before any forwarded member is called.
+      m_intGrp = New IDataGroupTemplate
+      m_intGrp.GroupName = sName
+
+      ' Cut
+      intDefs = New IEnumerationList
+      intDefs.Path = "BaffleCut"
+      ' Numbering starts at 1 and each name has its own value; renumbering changes which name an
+      ' already-set value maps to.
+      intDefs.Add("bcNone", , 1)
+      intDefs.Add("bcHorizontal", , 2)
+      intDefs.Add("bcVertical", , 3)
+      intDefs.Add("bcVerticalTop", , 4)
+      intDefs.Add("bcVerticalBottom", , 5)
+
+      intDef = New IDataItemDef
+      With intDef
+         .ItemName = "Cut"
+         .DataType = IDataItemDef.eDataObjectType.dotEnumeration
+         .DefaultVal = Nothing
+         ' The enumerations use a one-space unit string while the three lengths use metres.
+         .Units = " "
+         .EnumerationList = intDefs
+      End With
+      ' The key is kept equal to ItemName so lookups by either give the same item.
+      m_intGrp.AddItem(intDef, "Cut")
+
+      'OuterDiameter
+      intDef = New IDataItemDef
+      With intDef
+         .ItemName = "OuterDiameter"
+         ' Declared as dotSingle while the specialised group reads and writes this value as
+         ' Double.
+         .DataType = IDataItemDef.eDataObjectType.dotSingle
+         .DefaultVal = Nothing
+         .Units = "m"
+         .EnumerationList = Nothing
+      End With
+      m_intGrp.AddItem(intDef, "OuterDiameter")
+
+      ' Baffle type
+      intDefs = New IEnumerationList
+      ' Path has the same name as the ExchangerPackage.BaffleType type that BaffleTypeValue
+      ' returns.
+      intDefs.Path = "BaffleType"
+      intDefs.Add("btSingleSeg", , 1)
+      intDefs.Add("btDoubleSegInner", , 2)
+      intDefs.Add("btDoubleSegOuter", , 3)
+      intDefs.Add("btTripleSegInner", , 4)
+      intDefs.Add("btTripleSegOuter", , 5)
+      intDefs.Add("btTripleSegMiddle", , 6)
+
+      intDef = New IDataItemDef
+      With intDef
+         .ItemName = "BaffleType"
+         .DataType = IDataItemDef.eDataObjectType.dotEnumeration
+         .DefaultVal = Nothing
+         .Units = " "
+         .EnumerationList = intDefs
+      End With
+      m_intGrp.AddItem(intDef, "BaffleType")
+
+      ' Distances TopRHDistance
+      intDef = New IDataItemDef
+      With intDef
+         .ItemName = "TopRHDistance"
+         .DataType = IDataItemDef.eDataObjectType.dotSingle
+         .DefaultVal = Nothing
+         .Units = "m"
+         .EnumerationList = Nothing
+      End With
+      m_intGrp.AddItem(intDef, "TopRHDistance")
+
+      intDef = New IDataItemDef
+      With intDef
+         .ItemName = "BottomLHDistance"
+         .DataType = IDataItemDef.eDataObjectType.dotSingle
+         .DefaultVal = Nothing
+         .Units = "m"
+         .EnumerationList = Nothing
+      End With
+      m_intGrp.AddItem(intDef, "BottomLHDistance")
+
+   End Sub
+
+   Public Function AddGroupRef(ByVal intRef As DORLAZATemplate1.DORLAZAExchanger.IGroupRef, Optional ByVal sKey As String = "") As DORLAZATemplate1.DORLAZAExchanger.IGroupRef Implements _IDataGroupTemplate.AddGroupRef
+      AddGroupRef = m_intGrp.AddGroupRef(intRef, sKey)
+
+   End Function
+
+   Public Function AddItem(ByVal intItem As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef, Optional ByVal sKey As String = "") As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef Implements _IDataGroupTemplate.AddItem
+      AddItem = m_intGrp.AddItem(intItem, sKey)
+
+   End Function
+
+
+   Public Property GroupName() As String Implements _IDataGroupTemplate.GroupName
+      Get
+         GroupName = m_intGrp.GroupName
+
+      End Get
+      Set(ByVal Value As String)
+         m_intGrp.GroupName = Value
+
+      End Set
+   End Property
+
+   Public ReadOnly Property GroupRefCount() As Integer Implements _IDataGroupTemplate.GroupRefCount
+      Get
+         GroupRefCount = m_intGrp.GroupRefCount
+
+      End Get
+   End Property
+
+   Public ReadOnly Property GroupRefs(ByVal Index As Object) As DORLAZATemplate1.DORLAZAExchanger.IGroupRef
+      Get
+         GroupRefs = m_intGrp.GroupRefs(Index)
+
+      End Get
+   End Property
+
+   Public ReadOnly Property ItemCount() As Integer Implements _IDataGroupTemplate.ItemCount
+      Get
+         ItemCount = m_intGrp.ItemCount
+
+      End Get
+   End Property
+
+   Public ReadOnly Property Item(ByVal Index As Object) As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef Implements _IDataGroupTemplate.Item
+      Get
+         Item = m_intGrp.Item(Index)
+
+      End Get
+   End Property
+
+   Public Property ParentPackage() As DORLAZATemplate1.DORLAZAExchanger._ITemplatePackage Implements _IDataGroupTemplate.ParentPackage
+      Get
+         ParentPackage = m_intGrp.ParentPackage
+
+      End Get
+      Set(ByVal Value As DORLAZATemplate1.DORLAZAExchanger._ITemplatePackage)
+         m_intGrp.ParentPackage = Value
+
+      End Set
+   End Property
+
+   Public Sub Free() Implements _IDataGroupTemplate.Free
+      m_intGrp.Free()
+
+   End Sub
+
+
+   Public Sub New()
+      MyBase.New()
+
+      Class_Initialize_Renamed()
+
+   End Sub
+End Class

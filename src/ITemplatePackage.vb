@@ -1,0 +1,138 @@
+''' <summary>
+''' Collection of group templates. Each construction also reads the system decimal and thousands
+''' separators into the globals.
+''' </summary>
+Public Class ITemplatePackage
+    Implements _ITemplatePackage
+
+    ''' <summary>
+    ''' ANSI call that reads a value from the [intl] section. It fills the passed string buffer in
+    ''' place and ends the value with a null character.
+    ''' </summary>
+    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32) As Int32
+
+    Private _Collection As Collection
+    Private m_sTemplateName As String
+    Private m_sHandlerName As String
+
+    Public ReadOnly Property Items() As Collection Implements _ITemplatePackage.Items
+        Get
+            Items = _Collection
+        End Get
+    End Property
+
+
+    ''' <summary>
+    ''' Returns the text before the first null character, or the whole string if there is none.
+    ''' Example: "ab" &amp; vbNullChar &amp; "   " gives "ab". The position is held in Int16, so
+    ''' input must be shorter than 32768 characters.
+    ''' </summary>
+    Private Function ProcessNullTermSting(ByRef sNTermStr As String) As String
+        Dim sTmp As String
+        Dim intNullPos As Int16
+        sTmp = sNTermStr
+        intNullPos = InStr(sTmp, vbNullChar)
+        If intNullPos > 0 Then
+            sTmp = Left(sTmp, intNullPos - 1)
+        End If
+        ProcessNullTermSting = sTmp
+    End Function
+    ''' <summary>
+    ''' Always returns a new generic IDataGroup, whatever name is passed.
+    ''' </summary>
+    Public Function CreateDataGroup(ByVal sGroupName As String) As _IDataGroup Implements _ITemplatePackage.CreateDataGroup
+        CreateDataGroup = New IDataGroup
+    End Function
+    Public Function CreateDataGroupSet(ByVal sGroupName As String) As _IDataGroups Implements _ITemplatePackage.CreateDataGroupSet
+        CreateDataGroupSet = New IDataGroups
+    End Function
+    Public Function CreateDataItem(ByVal intItemDef As IDataItemDef) As _IDataItem Implements _ITemplatePackage.CreateDataItem
+        CreateDataItem = New IDataItem
+    End Function
+
+    Public Function Add(ByVal objNewMember As _IDataGroupTemplate, Optional ByVal sKey As String = "") As _IDataGroupTemplate Implements _ITemplatePackage.Add
+        ' With an empty key the template can be reached only by its 1-based index. A duplicate key
+        ' makes Collection.Add throw.
+        If Len(sKey) = 0 Then
+            _Collection.Add(objNewMember)
+        Else
+            _Collection.Add(objNewMember, sKey)
+        End If
+        Add = objNewMember
+    End Function
+
+
+    Public Property TemplatePackageName() As String Implements _ITemplatePackage.TemplatePackageName
+        Get
+            TemplatePackageName = m_sTemplateName
+        End Get
+        Set(ByVal Value As String)
+            m_sTemplateName = Value
+        End Set
+    End Property
+
+    Public Property HandlerName() As String Implements _ITemplatePackage.HandlerName
+        Get
+            HandlerName = m_sHandlerName
+        End Get
+        Set(ByVal Value As String)
+            m_sHandlerName = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroupTemplate
+        Get
+            Item = CType(_Collection.Item(vntIndexKey), _IDataGroupTemplate)
+        End Get
+    End Property
+
+
+    Public ReadOnly Property Count() As Integer Implements _ITemplatePackage.Count
+        Get
+            Count = _Collection.Count()
+        End Get
+    End Property
+    Public Sub Free() Implements _ITemplatePackage.Free
+        For Each grpTemp As IDataGroupTemplate In _Collection
+            grpTemp.Free()
+        Next grpTemp
+        ' After Free the collection is Nothing, so Items gives Nothing and Count fails.
+        _Collection = Nothing
+    End Sub
+
+    Private Sub Class_Initialize_Renamed()
+        Dim cq As String
+        Dim dq As String
+
+        'get decimal point separator
+        dq = New String(" "c, 255)
+        GetProfileString("intl", "sDecimal", ".", dq, 256)
+        ' Trim spaces from the string returned.
+        dq = Trim(dq)
+        ' Trim removes only spaces, which leaves the value followed by its null terminator;
+        ' dropping the last character removes that null. Example: "." & vbNullChar & 253 spaces
+        ' gives ".".
+        dq = Left(dq, Len(dq) - 1)
+
+        cq = New String(" "c, 255)
+        GetProfileString("intl", "sThousand", ",", cq, 256)
+        cq = ProcessNullTermSting(cq)
+        ' A separator that is a single space is kept as is rather than trimmed to empty. Any other
+        ' value is trimmed, then cut to its first character.
+        If cq <> " " Then
+            cq = Trim(cq)
+        End If
+        cq = Left(cq, 1)
+
+        ' These are global values, so the last package constructed decides them.
+        gobGlobals.gsDecimalPoint = dq
+        gobGlobals.gsThousandSep = cq
+    End Sub
+
+    Public Sub New()
+        MyBase.New()
+        _Collection = New Collection
+        Class_Initialize_Renamed()
+    End Sub
+
+End Class
