@@ -165,9 +165,9 @@ Public Class BaffleSupportPlate
       End Set
    End Property
 
-   Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups
+   Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
       Get
-         SubGroupList = m_objSrcGroup.SubGroups(sGroupName)
+         SubGroupList = m_objSrcGroup.SubGroupList(sGroupName)
 
       End Get
    End Property
@@ -194,7 +194,7 @@ Public Class BaffleSupportPlate
       End Set
    End Property
 
-   Public Property Template() As _IDataGroupTemplate
+   Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
       Get
          Template = m_objSrcGroup.Template
       End Get
@@ -203,13 +203,13 @@ Public Class BaffleSupportPlate
       End Set
    End Property
 
-   Public ReadOnly Property ContainerDataSet() As DataSet
+   Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
       Get
          ContainerDataSet = m_intSrcGroupObj.ContainerDataSet
       End Get
    End Property
 
-   Public ReadOnly Property DisplayName() As String
+   Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
       Get
          DisplayName = m_intSrcGroupObj.DisplayName
       End Get

@@ -106,12 +106,12 @@ Public Class BaffleSupportPlateTempl
 
    End Sub
 
-   Public Function AddGroupRef(ByVal intRef As DORLAZATemplate1.DORLAZAExchanger.IGroupRef, Optional ByVal sKey As String = "") As DORLAZATemplate1.DORLAZAExchanger.IGroupRef Implements _IDataGroupTemplate.AddGroupRef
+   Public Function AddGroupRef(ByVal intRef As IGroupRef, Optional ByVal sKey As String = "") As IGroupRef Implements _IDataGroupTemplate.AddGroupRef
       AddGroupRef = m_intGrp.AddGroupRef(intRef, sKey)
 
    End Function
 
-   Public Function AddItem(ByVal intItem As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef, Optional ByVal sKey As String = "") As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef Implements _IDataGroupTemplate.AddItem
+   Public Function AddItem(ByVal intItem As IDataItemDef, Optional ByVal sKey As String = "") As IDataItemDef Implements _IDataGroupTemplate.AddItem
       AddItem = m_intGrp.AddItem(intItem, sKey)
 
    End Function
@@ -135,7 +135,7 @@ Public Class BaffleSupportPlateTempl
       End Get
    End Property
 
-   Public ReadOnly Property GroupRefs(ByVal Index As Object) As DORLAZATemplate1.DORLAZAExchanger.IGroupRef
+   Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
       Get
          GroupRefs = m_intGrp.GroupRefs(Index)
 
@@ -149,19 +149,19 @@ Public Class BaffleSupportPlateTempl
       End Get
    End Property
 
-   Public ReadOnly Property Item(ByVal Index As Object) As DORLAZATemplate1.DORLAZAExchanger.IDataItemDef Implements _IDataGroupTemplate.Item
+   Public ReadOnly Property Item(ByVal Index As Object) As IDataItemDef Implements _IDataGroupTemplate.Item
       Get
          Item = m_intGrp.Item(Index)
 
       End Get
    End Property
 
-   Public Property ParentPackage() As DORLAZATemplate1.DORLAZAExchanger._ITemplatePackage Implements _IDataGroupTemplate.ParentPackage
+   Public Property ParentPackage() As _ITemplatePackage Implements _IDataGroupTemplate.ParentPackage
       Get
          ParentPackage = m_intGrp.ParentPackage
 
       End Get
-      Set(ByVal Value As DORLAZATemplate1.DORLAZAExchanger._ITemplatePackage)
+      Set(ByVal Value As _ITemplatePackage)
          m_intGrp.ParentPackage = Value
 
       End Set

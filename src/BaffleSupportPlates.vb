@@ -20,21 +20,21 @@ Public Class BaffleSupportPlates
       End Get
    End Property
 
-   Public ReadOnly Property Count() As Integer
+   Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
       Get
          Count = m_objSrcSet.Count
 
       End Get
    End Property
 
-   Public ReadOnly Property Items() As Microsoft.VisualBasic.Collection
+   Public ReadOnly Property Items() As Microsoft.VisualBasic.Collection Implements _IDataGroups.Items
       Get
          Items = m_objSrcSet.Items
 
       End Get
    End Property
 
-   Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+   Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
       Get
          ' Goes through the Items collection rather than the source set's Item, so either a
          ' position or a key is accepted.

@@ -34,7 +34,7 @@ Public Class CentrePosition
     Public Event CreatedSubGroup(ByRef intParent As _IDataGroup, ByRef intNewGroup As _IDataGroup) Implements _IDataGroup.CreatedSubGroup
     Public Event DeletingSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletingSubGroup     'Event Declarations
     Public Event DeletedSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletedSubGroup
-    Public Event FreeMe As _IDataGroup.FreeMeEventHandler 'Raised to request the object be freed
+    Public Event FreeMe As _IDataGroup.FreeMeEventHandler Implements _IDataGroup.FreeMe 'Raised to request the object be freed
 
 
     'For each member of the specialisation, add a Get-Let (read-write) OR Get-only (read-only)
@@ -137,9 +137,9 @@ Public Class CentrePosition
         End Set
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
-            Return CType(Me.m_objSrcGroup.SubGroups.Item(sGroupName), _IDataGroups)
+            Return CType(Me.m_objSrcGroup.SubGroupList(sGroupName), _IDataGroups)
         End Get
     End Property
 
@@ -162,7 +162,7 @@ Public Class CentrePosition
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -171,13 +171,13 @@ Public Class CentrePosition
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return Me.m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get
@@ -320,13 +320,13 @@ Public Class CentrePositions
         End Get
     End Property
 
-    Public ReadOnly Property Items() As Collection
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Return Me.m_objSrcSet.Count
         End Get
@@ -334,7 +334,7 @@ Public Class CentrePositions
 
     'All code below here is common to ALL SPECIALISED GROUP COLLECTIONS, unless
     '  otherwise stated.
-    Default Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+    Default Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
         Get
             'Used when retrieving element from collection item referenced
             '  by vntIndexKey.  Because this is the default property, the
@@ -453,7 +453,7 @@ Public Class CentrePositionTempl
         End Get
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return m_intGrp.GroupRefs(Index)
         End Get

@@ -70,7 +70,7 @@ Public Class RodLine
 			TryCast(m_objSrcGroup, _IDataObject).ParentGroup = value
 		End Set
 	End Property
-	ReadOnly Property SubGroupList(sGroupName) As _IDataGroups
+	ReadOnly Property SubGroupList(sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
 		Get
 			Return m_objSrcGroup.SubGroupList(sGroupName)
 		End Get
@@ -92,7 +92,7 @@ Public Class RodLine
 			m_objSrcGroup.Tag = value
 		End Set
 	End Property
-	Property Template As _IDataGroupTemplate
+	Property Template As _IDataGroupTemplate Implements _IDataGroup.Template
 		Get
 			Return m_objSrcGroup.Template
 		End Get
@@ -100,12 +100,12 @@ Public Class RodLine
 			m_objSrcGroup.Template = Value
 		End Set
 	End Property
-	Public ReadOnly Property ContainerDataSet As DataSet
+	Public ReadOnly Property ContainerDataSet As DataSet Implements _IDataObject.ContainerDataSet
 		Get
 			Return m_intSrcGroupObj.ContainerDataSet
 		End Get
 	End Property
-	ReadOnly Property DisplayName As String
+	ReadOnly Property DisplayName As String Implements _IDataObject.DisplayName
 		Get
 			DisplayName = m_intSrcGroupObj.DisplayName
 		End Get
@@ -258,7 +258,7 @@ Public Class RodLineTempl
 			Return m_intGrp.GroupRefCount
 		End Get
 	End Property
-	Public ReadOnly Property GroupRefs(Index) As IGroupRef
+	Public ReadOnly Property GroupRefs(Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
 		Get
 			Return m_intGrp.GroupRefs(Index)
 		End Get

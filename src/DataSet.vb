@@ -121,13 +121,13 @@ Public Class DataSet
     '------------------------------------------------------------------------------------
     'Implementation of _IDataObject Interface
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = Me
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             DisplayName = "DataSet"
         End Get

@@ -123,7 +123,7 @@ Public Class DetunningBaffle
         End Set
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             SubGroupList = m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -147,7 +147,7 @@ Public Class DetunningBaffle
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template()
         End Get
@@ -159,14 +159,14 @@ Public Class DetunningBaffle
     '-------------------------------------------------------------
     'Make available + pass through standard object properties
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
 		Get
 			ContainerDataSet = m_intSrcGroupObj.ContainerDataSet()
 		End Get
 	End Property
 	
 	
-	Public ReadOnly Property DisplayName() As String
+	Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
 		Get
 			DisplayName = m_intSrcGroupObj.DisplayName()
 		End Get

@@ -109,7 +109,7 @@ Public Class DetunningBaffleTempl
 
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
 
         Get
             GroupRefs = m_intGrp.GroupRefs(Index)

@@ -182,7 +182,7 @@ Public Class DummyTubeLine
     ''' This uses the source group's default indexed property, the same lookup
     ''' sb_ConnectSpecialRefs uses to fetch "CentrePosition".
     ''' </summary>
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup(sGroupName)
         End Get
@@ -210,7 +210,7 @@ Public Class DummyTubeLine
     ''' <summary>
     ''' This is not bound to _IDataGroup, and setting it replaces the source group's template.
     ''' </summary>
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -226,15 +226,14 @@ Public Class DummyTubeLine
     ''' <value></value>
     ''' <remarks>
     ''' </remarks>
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
-            ' ContainerDataSet and DisplayName belong to no implemented interface, so they are
-            ' reachable only through a DummyTubeLine reference.
+            ' ContainerDataSet and DisplayName implement _IDataObject, so any reference reaches them.
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName As String
+    Public ReadOnly Property DisplayName As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

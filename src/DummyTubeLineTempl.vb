@@ -123,7 +123,7 @@ Public Class DummyTubeLineTempl
         End Get
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             GroupRefs = m_intGrp.GroupRefs(Index)
         End Get

@@ -12,7 +12,7 @@ Public Class DummyTubeLines
     ''' Items, Count and Item are not interface-bound, so callers holding only _IDataGroups
     ''' cannot reach them.
     ''' </summary>
-    Public ReadOnly Property Items() As Collection
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
@@ -21,12 +21,12 @@ Public Class DummyTubeLines
         Return m_objSrcSet.Exists(sKey)
     End Function
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Return m_objSrcSet.Count
         End Get
     End Property
-    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
         Get
             Return m_objSrcSet(vntIndexKey)
         End Get

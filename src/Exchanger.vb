@@ -135,9 +135,9 @@ Public Class Exchanger
 
     '------------------------------------------------------------------------------------------------------------------------------------------
     'PUBLIC         FROM       _IDataGroup             SubGroup
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
-            Return m_objSrcGroup.SubGroups(sGroupName)
+            Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
     End Property
     Public ReadOnly Property SubGroups() As IDataGroups Implements _IDataGroup.SubGroups
@@ -164,7 +164,7 @@ Public Class Exchanger
 
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -180,14 +180,14 @@ Public Class Exchanger
 
     '------------------------------------------------------------------------------------------------------------------------------------------
     'PUBLIC                                            ContainerDataSet
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
     '------------------------------------------------------------------------------------------------------------------------------------------
     'PUBLIC                                            DisplayName
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get
@@ -225,10 +225,10 @@ Public Class Exchanger
         ' Item 1 of each named collection is taken. CType throws if it is missing or is not
         ' the matching class. These references are filled only here; sub-group create, delete,
         ' count and XML load calls leave them pointing at whatever was connected last.
-        m_grp_Shell = CType(m_objSrcGroup.SubGroups("Shell").Item(1), HXShell)                    'Transfer the group reference
-        m_grp_TubeBundle = CType(m_objSrcGroup.SubGroups("TubeBundle").Item(1), TubeBundle)
-        m_grp_FrontHead = CType(m_objSrcGroup.SubGroups("FrontHead").Item(1), FrontHead)
-        m_grp_RearHead = CType(m_objSrcGroup.SubGroups("RearHead").Item(1), RearHead)
+        m_grp_Shell = CType(m_objSrcGroup.SubGroupList("Shell").Item(1), HXShell)                    'Transfer the group reference
+        m_grp_TubeBundle = CType(m_objSrcGroup.SubGroupList("TubeBundle").Item(1), TubeBundle)
+        m_grp_FrontHead = CType(m_objSrcGroup.SubGroupList("FrontHead").Item(1), FrontHead)
+        m_grp_RearHead = CType(m_objSrcGroup.SubGroupList("RearHead").Item(1), RearHead)
 
     End Sub
 

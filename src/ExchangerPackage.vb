@@ -310,7 +310,7 @@ Public Class ExchangerPackage
     End Get
   End Property
 
-  Public ReadOnly Property Item(vntIndexKey As Object) As _IDataGroupTemplate
+  Public ReadOnly Property Item(vntIndexKey As Object) As _IDataGroupTemplate Implements _ITemplatePackage.Item
     Get
       Item = m_intPackage.Item(vntIndexKey)
     End Get

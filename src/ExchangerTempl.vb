@@ -104,7 +104,7 @@ Public Class ExchangerTempl
   '---VBPE-IGNORE-LINE
 
   '+++VBPE-IGNORE-LINE
-  Public ReadOnly Property GroupRefs(Index As Object) As IGroupRef
+  Public ReadOnly Property GroupRefs(Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
     Get
       GroupRefs = m_intGrp.GroupRefs(Index)
     End Get

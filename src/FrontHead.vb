@@ -82,7 +82,7 @@ Public Class FrontHead
     ''' value is 3. eSource selects which data source is read or written, and defaults to
     ''' dsStdOrder.
     ''' </summary>
-    Public Property FrontHeadTypeValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As ExchangerPackage.FrontHeadType Implements _FrontHead.FrontHeadTypeValue
+    Public Property FrontHeadTypeValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As ExchangerPackage.FrontHeadType
         Get
             Return CType(m_var_FrontHeadType.Value(eSource), ExchangerPackage.FrontHeadType)
         End Get

@@ -173,7 +173,7 @@ Public Class HXShell
     ''' <summary>
     ''' Uses the source group's default property to fetch a sub-group collection by name.
     ''' </summary>
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup(sGroupName)
         End Get
@@ -198,7 +198,7 @@ Public Class HXShell
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -207,13 +207,13 @@ Public Class HXShell
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

@@ -92,7 +92,7 @@ Public Class IDataGroup
         End Get
     End Property
 
-    Public ReadOnly Property ContainerDataSet As DataSet Implements _IDataGroup.ContainerDataSet
+    Public ReadOnly Property ContainerDataSet As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = m_objParentDS
         End Get

@@ -45,7 +45,7 @@ Public Class IDataGroupTemplate
         End Get
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Dim intItem As Object
             ' Integer or Short indexes are positions counted from zero, found by walking the

@@ -207,7 +207,7 @@ Friend Class IDataItem
         End Get
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ' Depends on the parent group being set. With no parent, the member access throws
             ' NullReferenceException.
@@ -216,7 +216,7 @@ Friend Class IDataItem
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intItemDef.ItemName
         End Get

@@ -30,6 +30,13 @@ Public Class IDataItems
         End Get
     End Property
 
+    ''' <summary>
+    ''' Whether an item is held under the key.
+    ''' </summary>
+    Public Function Exists(ByVal sKey As String) As Boolean
+        Return _Collection.Contains(sKey)
+    End Function
+
     Friend Sub Remove(ByVal vntIndexKey As Object)
         _Collection.Remove(vntIndexKey)
     End Sub

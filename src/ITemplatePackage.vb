@@ -80,7 +80,7 @@ Public Class ITemplatePackage
         End Set
     End Property
 
-    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroupTemplate
+    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroupTemplate Implements _ITemplatePackage.Item
         Get
             Item = CType(_Collection.Item(vntIndexKey), _IDataGroupTemplate)
         End Get

@@ -151,7 +151,7 @@ Public Class ImpingementPlate
             TryCast(m_objSrcGroup, _IDataObject).ParentGroup = Value
         End Set
     End Property
-    Public ReadOnly Property SubGroupList(sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             ' Uses the source group's default property to fetch the list of sub-groups with this
             ' name.
@@ -175,7 +175,7 @@ Public Class ImpingementPlate
             m_objSrcGroup.Tag = Value
         End Set
     End Property
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template
         End Get
@@ -183,12 +183,12 @@ Public Class ImpingementPlate
             m_objSrcGroup.Template = Value
         End Set
     End Property
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             DisplayName = m_intSrcGroupObj.DisplayName
         End Get

@@ -131,7 +131,7 @@ Public Class ImpingementPlateTempl
 
 	' *****************************************************************
 	' Get a group ref object from the collection.
-    Public ReadOnly Property GroupRefs(Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
 		Get
 			GroupRefs = m_intGrp.GroupRefs(Index)
 		End Get

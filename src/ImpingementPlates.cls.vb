@@ -49,19 +49,19 @@ Public Class ImpingementPlates
 		End Set
 	End Property
 
-    Public ReadOnly Property Items() as Collection
+    Public ReadOnly Property Items() as Collection Implements _IDataGroups.Items
         Get
             Items = m_objSrcSet.Items
         End Get
     End Property
 
-    Public ReadOnly Property Count() as Integer
+    Public ReadOnly Property Count() as Integer Implements _IDataGroups.Count
         Get
             Count = m_objSrcSet.Count
         End Get
     End Property
 
-    Public ReadOnly Property Item(vntIndexKey as Object) as _IDataGroup
+    Public ReadOnly Property Item(vntIndexKey as Object) as _IDataGroup Implements _IDataGroups.Item
         Get
             Item = m_objSrcSet.Item(vntIndexKey)
         End Get

@@ -81,7 +81,7 @@ Public Class ImpingementRodLine
     ''' Not part of any interface; it reaches sub-group sets by name through the source group's
     ''' default property.
     ''' </summary>
-    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup(sGroupName)
         End Get
@@ -105,7 +105,7 @@ Public Class ImpingementRodLine
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -114,13 +114,13 @@ Public Class ImpingementRodLine
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DrabeVo.DataSet
+    Public ReadOnly Property ContainerDataSet() As DrabeVo.DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
   
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

@@ -56,7 +56,7 @@ Public Class ImpingementRodLineTempl
         End Get
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return m_intGrp.GroupRefs(Index)
         End Get

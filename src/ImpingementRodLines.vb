@@ -19,21 +19,21 @@ Public Class ImpingementRodLines
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Count = m_objSrcSet.Count()
         End Get
     End Property
 
 
-    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroup
+    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroup Implements _IDataGroups.Item
         Get
             Item = m_objSrcSet.Item(vntIndexKey)
         End Get
     End Property
 
 
-    Public ReadOnly Property Items() As Collection
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Items = m_objSrcSet.Items
         End Get

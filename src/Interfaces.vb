@@ -129,6 +129,8 @@ Partial Public Interface _IDataGroup
     Function CanDeleteSubGroup(ByVal sGroupName As String) As Boolean
     Function CreateSubGroup(ByVal sGroupName As String) As _IDataGroup
     Function FindObject(ByVal sID As String) As _IDataObject
+    Default ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Property Template() As _IDataGroupTemplate
 End Interface
 
 Public Interface _IDataGroupTemplate
@@ -140,6 +142,7 @@ Public Interface _IDataGroupTemplate
     Sub Free()
     Function AddGroupRef(ByVal intRef As IGroupRef, Optional ByVal sKey As String = "") As IGroupRef
     Function AddItem(ByVal intItem As IDataItemDef, Optional ByVal sKey As String = "") As IDataItemDef
+    Default ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
 End Interface
 
 Public Interface _IDataGroups
@@ -147,6 +150,9 @@ Public Interface _IDataGroups
     Function Add(ByVal objNewMember As _IDataGroup) As _IDataGroup
     Sub Remove(ByVal vntIndexKey As Object)
     Function Exists(ByVal sKey As String) As Boolean
+    ReadOnly Property Count() As Integer
+    ReadOnly Property Items() As Collection
+    Default ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
 End Interface
 
 Public Interface _IDataItem
@@ -173,6 +179,8 @@ Partial Public Interface _IDataObject
     ReadOnly Property ObjectType() As IDataItemDef.eDataObjectType
     Function MakeXMLContent(ByRef XMLDoc As System.Xml.XmlDocument) As System.Xml.XmlDocumentFragment
     Sub LoadXML(ByRef intElement As System.Xml.XmlElement)
+    ReadOnly Property ContainerDataSet() As DataSet
+    ReadOnly Property DisplayName() As String
 End Interface
 
 Public Interface _IGroupCallbackSource
@@ -193,6 +201,7 @@ Public Interface _ITemplatePackage
     ''' </summary>
     Function CreateDataGroupSet(ByVal sGroupName As String) As _IDataGroups
     Function CreateDataItem(ByVal intItemDef As IDataItemDef) As _IDataItem
+    Default ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroupTemplate
 End Interface
 
 Public Interface _ITemplatePackageHandler

@@ -50,7 +50,7 @@ Public Class Nozzle '--AutoSpDGS(append to class header)
     End Property
 
     Public Property internalDiameterValue(
-                Optional ByVal eSource As DOIntfs._IDataItem.eDataSource = DOIntfs._IDataItem.eDataSource.dsStdOrder) As Double Implements _Nozzle.internalDiameterValue
+                Optional ByVal eSource As DOIntfs._IDataItem.eDataSource = DOIntfs._IDataItem.eDataSource.dsStdOrder) As Double
         Get
             ' Reads through the data item cached at template time, so this fails if used
             ' before MakeFromTemplate. eSource defaults to dsStdOrder.

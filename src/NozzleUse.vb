@@ -117,7 +117,7 @@ Public Class NozzleUse
             TryCast(m_objSrcGroup, _IDataObject).ParentGroup = Value
         End Set
     End Property
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -139,7 +139,7 @@ Public Class NozzleUse
             m_objSrcGroup.Tag = Value
         End Set
     End Property
-    Public Property Template As _IDataGroupTemplate
+    Public Property Template As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -147,12 +147,12 @@ Public Class NozzleUse
             m_objSrcGroup.Template = Value
         End Set
     End Property
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

@@ -42,14 +42,14 @@ Public Class PassRegion
     ''' </summary>
     Private m_grpset_TubeLine As TubeLines
 
-    Public Event CreatedSubGroup(ByRef intParent As DrabeVoInterfaces.DrabeVoVB._IDataGroup, ByRef intNewGroup As DrabeVoInterfaces.DrabeVoVB._IDataGroup) Implements _IDataGroup.CreatedSubGroup
-    Public Event DeletingSubGroup(ByRef intParent As DrabeVoInterfaces.DrabeVoVB._IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletingSubGroup
+    Public Event CreatedSubGroup(ByRef intParent As _IDataGroup, ByRef intNewGroup As _IDataGroup) Implements _IDataGroup.CreatedSubGroup
+    Public Event DeletingSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletingSubGroup
     Public Event DeletedSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletedSubGroup
-    Private Event ReleaseMe(ByRef intGroup As DrabeVoInterfaces.DrabeVoVB._IDataGroup) Implements DrabeVoInterfaces.DrabeVoVB._IDataGroup.FreeMe
+    Private Event ReleaseMe(ByRef intGroup As _IDataGroup) Implements _IDataGroup.FreeMe
 
 #Region " Local flow functions "
 
-    ReadOnly Property nBlankedTubes() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.nBlankedTubes
+    ReadOnly Property nBlankedTubes() As _IDataItem Implements _PassRegion.nBlankedTubes
         Get
             Return m_var_nBlankedTubes
         End Get
@@ -58,7 +58,7 @@ Public Class PassRegion
     ''' eSource defaults to dsStdOrder, so callers that omit it read and write the standard source
     ''' of the item.
     ''' </summary>
-    Public Property nBlankedTubesValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Integer Implements _PassRegion.nBlankedTubesValue
+    Public Property nBlankedTubesValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer
         Get
             Return m_var_nBlankedTubes.Value(eSource)
         End Get
@@ -68,12 +68,12 @@ Public Class PassRegion
     End Property
 
 
-    ReadOnly Property passNumber() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.passNumber
+    ReadOnly Property passNumber() As _IDataItem Implements _PassRegion.passNumber
         Get
             Return m_var_passNumber
         End Get
     End Property
-    Public Property passNumberValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Integer Implements _PassRegion.passNumberValue
+    Public Property passNumberValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer Implements _PassRegion.passNumberValue
         Get
             Return m_var_passNumber.Value(eSource)
         End Get
@@ -83,7 +83,7 @@ Public Class PassRegion
     End Property
 
 
-    ReadOnly Property xMin() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.xMin
+    ReadOnly Property xMin() As _IDataItem Implements _PassRegion.xMin
         Get
             Return m_var_xMin
         End Get
@@ -91,7 +91,7 @@ Public Class PassRegion
     ''' <summary>
     ''' These are typed Double, while PassRegionTempl declares the item as Single.
     ''' </summary>
-    Public Property xMinValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.xMinValue
+    Public Property xMinValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.xMinValue
         Get
             Return m_var_xMin.Value(eSource)
         End Get
@@ -101,12 +101,12 @@ Public Class PassRegion
     End Property
 
 
-    ReadOnly Property xMax() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.xMax
+    ReadOnly Property xMax() As _IDataItem Implements _PassRegion.xMax
         Get
             Return m_var_xMax
         End Get
     End Property
-    Public Property xMaxValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.xMaxValue
+    Public Property xMaxValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.xMaxValue
         Get
             Return m_var_xMax.Value(eSource)
         End Get
@@ -116,12 +116,12 @@ Public Class PassRegion
     End Property
 
 
-    ReadOnly Property yMin() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.yMin
+    ReadOnly Property yMin() As _IDataItem Implements _PassRegion.yMin
         Get
             Return m_var_yMin
         End Get
     End Property
-    Public Property yMinValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.yMinValue
+    Public Property yMinValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.yMinValue
         Get
             Return m_var_yMin.Value(eSource)
         End Get
@@ -131,12 +131,12 @@ Public Class PassRegion
     End Property
 
 
-    ReadOnly Property yMax() As DrabeVoInterfaces.DrabeVoVB._IDataItem Implements _PassRegion.yMax
+    ReadOnly Property yMax() As _IDataItem Implements _PassRegion.yMax
         Get
             Return m_var_yMax
         End Get
     End Property
-    Public Property yMaxValue(Optional ByVal eSource As DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource = DrabeVoInterfaces.DrabeVoVB._IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.yMaxValue
+    Public Property yMaxValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double Implements _PassRegion.yMaxValue
         Get
             Return m_var_yMax.Value(eSource)
         End Get
@@ -146,7 +146,7 @@ Public Class PassRegion
     End Property
 
 
-    Public ReadOnly Property TubeLine() As DrabeVoInterfaces.DrabeVoVB._TubeLines Implements _PassRegion.TubeLine
+    Public ReadOnly Property TubeLine() As _TubeLines Implements _PassRegion.TubeLine
         Get
             Return m_grpset_TubeLine
 
@@ -155,11 +155,11 @@ Public Class PassRegion
     End Property
 
     ''' <summary>Get/set the object that holds our data</summary>
-    Public Property SourceGroup() As DrabeVoInterfaces.DrabeVoVB._IDataGroup Implements _IDGSpecialisation.SourceGroup
+    Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
             Return m_objSrcGroup
         End Get
-        Set(ByVal Value As DrabeVoInterfaces.DrabeVoVB._IDataGroup)
+        Set(ByVal Value As _IDataGroup)
             ' Replacing the source does not reconnect the special references. They keep pointing
             ' at the previous group's items until MakeFromTemplate is called again.
             m_objSrcGroup = Value

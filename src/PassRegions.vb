@@ -6,9 +6,9 @@ Imports DrabeVoInterfaces.DrabeVoVB
 ''' before any other member, since every member dereferences m_objSrcSet.
 ''' </summary>
 Public Class PassRegions
-    Implements DrabeVoInterfaces.DrabeVoVB._PassRegions
-    Implements DrabeVoInterfaces.DrabeVoVB._IDGSSpecialisation
-    Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups
+    Implements _PassRegions
+    Implements _IDGSSpecialisation
+    Implements _IDataGroups
 
     Private m_objSrcSet As IDataGroups
 
@@ -16,20 +16,20 @@ Public Class PassRegions
     ''' Reachable only through _PassRegions.Item. The element is converted to _PassRegion, so this
     ''' fails at run time for any member that does not implement it.
     ''' </summary>
-    Private ReadOnly Property PassRegions_Item(ByVal vntIndexKey As Object) As DrabeVoInterfaces.DrabeVoVB._PassRegion Implements DrabeVoInterfaces.DrabeVoVB._PassRegions.Item
+    Private ReadOnly Property PassRegions_Item(ByVal vntIndexKey As Object) As _PassRegion Implements _PassRegions.Item
         Get
             Return m_objSrcSet(vntIndexKey)
         End Get
     End Property
 
 
-    Public ReadOnly Property Items() As Microsoft.VisualBasic.Collection Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Items
+    Public ReadOnly Property Items() As Microsoft.VisualBasic.Collection Implements _IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Count
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Return m_objSrcSet.Count
         End Get
@@ -38,13 +38,13 @@ Public Class PassRegions
     ''' <summary>
     ''' This returns the same element as the typed Item above, seen as a plain _IDataGroup.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal vntIndexKey As Object) As DrabeVoInterfaces.DrabeVoVB._IDataGroup Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Item
+    Default Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
         Get
             Return m_objSrcSet(vntIndexKey)
         End Get
     End Property
 
-    Public ReadOnly Property UniqueIndex() As Integer Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.UniqueIndex
+    Public ReadOnly Property UniqueIndex() As Integer Implements _IDataGroups.UniqueIndex
         Get
             Return m_objSrcSet.UniqueIndex
         End Get
@@ -53,21 +53,21 @@ Public Class PassRegions
     ''' <summary>
     ''' This is write-only. Assigning a new set redirects every member at once.
     ''' </summary>
-    WriteOnly Property SourceGroupSet() As IDataGroups Implements DrabeVoInterfaces.DrabeVoVB._IDGSSpecialisation.SourceGroupSet
+    WriteOnly Property SourceGroupSet() As IDataGroups Implements _IDGSSpecialisation.SourceGroupSet
         Set(ByVal objNewMember As IDataGroups)
             m_objSrcSet = objNewMember
         End Set
     End Property
 
-    Public Overloads Function Add(ByVal objNewMember As DrabeVoInterfaces.DrabeVoVB._IDataGroup) As DrabeVoInterfaces.DrabeVoVB._IDataGroup Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Add
+    Public Overloads Function Add(ByVal objNewMember As _IDataGroup) As _IDataGroup Implements _IDataGroups.Add
         Return m_objSrcSet.Add(objNewMember)
     End Function
 
-    Public Function Exists(ByVal sKey As String) As Boolean Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Exists
+    Public Function Exists(ByVal sKey As String) As Boolean Implements _IDataGroups.Exists
         Return m_objSrcSet.Exists(sKey)
     End Function
 
-    Public Overloads Sub Remove(ByVal vntIndexKey As Object) Implements DrabeVoInterfaces.DrabeVoVB._IDataGroups.Remove
+    Public Overloads Sub Remove(ByVal vntIndexKey As Object) Implements _IDataGroups.Remove
         m_objSrcSet.Remove(vntIndexKey)
     End Sub
 

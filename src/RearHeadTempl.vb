@@ -71,7 +71,7 @@ Implements _IDataGroupTemplate
       GroupRefCount = m_intGrp.GroupRefCount
     End Get
   End Property
-  Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef
+  Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
     Get
       GroupRefs = m_intGrp.GroupRefs(Index)
     End Get

@@ -164,7 +164,7 @@ Public Class Region
         End Set
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -189,7 +189,7 @@ Public Class Region
         End Set
     End Property
 
-    Property Template() As _IDataGroupTemplate
+    Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -198,7 +198,7 @@ Public Class Region
         End Set
     End Property
 
-    ReadOnly Property ContainerDataSet() As DataSet
+    ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ' m_intSrcGroupObj is set only in the SourceGroup setter, so this and the other
             ' _IDataObject members need a group assigned first.
@@ -206,7 +206,7 @@ Public Class Region
         End Get
     End Property
 
-    ReadOnly Property DisplayName() As String
+    ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

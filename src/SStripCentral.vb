@@ -153,7 +153,7 @@ Public Class SStripCentral
     ''' This is the default property, so m_objSrcGroup("name") in sb_ConnectSpecialRefs resolves
     ''' through the same lookup on the source.
     ''' </summary>
-    Default Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Default Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -178,7 +178,7 @@ Public Class SStripCentral
         End Set
     End Property
 
-    Public Property Template As _IDataGroupTemplate
+    Public Property Template As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -187,13 +187,13 @@ Public Class SStripCentral
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet As DataSet
+    Public ReadOnly Property ContainerDataSet As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName As String
+    Public ReadOnly Property DisplayName As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

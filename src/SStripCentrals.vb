@@ -22,13 +22,13 @@ Public Class SStripCentrals
         End Get
     End Property
 
-    Public ReadOnly Property Items As Collection
+    Public ReadOnly Property Items As Collection Implements _IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Return m_objSrcSet.Count
         End Get
@@ -37,7 +37,7 @@ Public Class SStripCentrals
     ''' <summary>
     ''' Returns the untyped group, with no cast, for callers that hold this class directly.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
         Get
             Return m_objSrcSet.Item(vntIndexKey)
         End Get

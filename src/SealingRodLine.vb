@@ -19,10 +19,10 @@ Public Class SealingRodLine
         End Get
     End Property
     '
-    Default Public Property diameterValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double
+    Public Property diameterValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double
         Get
-            ' The template declares this item as dotSingle. It is widened to Double here, so the
-            ' default indexer (e.g. line(ds)) reads the diameter in metres.
+            ' The template declares this item as dotSingle. It is widened to Double here, so
+            ' diameterValue(ds) reads the diameter in metres.
             Return CDbl(Me.m_var_diameter.Value(eSource))
         End Get
         Set(value As Double)
@@ -82,7 +82,7 @@ Public Class SealingRodLine
         End Set
     End Property
     '
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return Me.m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -107,7 +107,7 @@ Public Class SealingRodLine
         End Set
     End Property
     '
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return Me.m_objSrcGroup.Template
         End Get
@@ -116,7 +116,7 @@ Public Class SealingRodLine
         End Set
     End Property
     '
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ' This uses the cast cached in the SourceGroup setter, so it fails if SourceGroup was
             ' never assigned.
@@ -124,7 +124,7 @@ Public Class SealingRodLine
         End Get
     End Property
     '
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             DisplayName = Me.m_intSrcGroupObj.DisplayName
         End Get

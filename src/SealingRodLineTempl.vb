@@ -76,7 +76,7 @@ Public Class SealingRodLineTempl
         End Get
     End Property
     '
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return (Me.m_intGrp.GroupRefs(Index))
         End Get

@@ -7,7 +7,7 @@ Public Class SealingRodLines
     '
     Private m_objSrcSet As IDataGroups
     '
-    Public ReadOnly Property Items() As Collection
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Items = Me.m_objSrcSet.Items
         End Get
@@ -21,13 +21,13 @@ Public Class SealingRodLines
         End Get
     End Property
     '
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Count = Me.m_objSrcSet.Count
         End Get
     End Property
     '
-    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+    Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
         Get
             Return (Me.m_objSrcSet.Item(vntIndexKey))
         End Get

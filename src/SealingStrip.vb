@@ -38,11 +38,11 @@ Public Class SealingStrip
     End Property
 
     ''' <summary>
-    ''' Default property with an optional argument, so strip() or strip(eSource) reads setNumber.
+    ''' Reads setNumber through the source that eSource picks (dsStdOrder when omitted).
     ''' CInt rounds halves to even (2.5 gives 2, 3.5 gives 4), turns Nothing into 0 and throws
     ''' OverflowException outside the Integer range.
     ''' </summary>
-    Default Public Property setNumberValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer
+    Public Property setNumberValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer
         Get
             setNumberValue = CInt(m_var_setNumber.Value(eSource))
         End Get
@@ -154,7 +154,7 @@ Public Class SealingStrip
 
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             ' Indexing the source group by name returns the list of sub-groups with that name.
             SubGroupList = m_objSrcGroup(sGroupName)
@@ -179,7 +179,7 @@ Public Class SealingStrip
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template
         End Get
@@ -188,13 +188,13 @@ Public Class SealingStrip
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             DisplayName = m_intSrcGroupObj.DisplayName
         End Get

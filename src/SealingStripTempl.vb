@@ -102,7 +102,7 @@ Public Class SealingStripTempl
             Return m_intGrp.GroupRefCount
         End Get
     End Property
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return m_intGrp.GroupRefs(Index)
         End Get

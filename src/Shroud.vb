@@ -170,9 +170,9 @@ Public Class Shroud
 
 
     ''<summary>Subgroups of this group</summary>
-    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
-            Return m_objSrcGroup.Item(sGroupName)
+            Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
     End Property
 
@@ -199,7 +199,7 @@ Public Class Shroud
 
 
     ''<summary>Group template object</summary>
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template
         End Get
@@ -209,14 +209,14 @@ Public Class Shroud
     End Property
 
     ''<summary>Container dataset - the dataset to which this object belongs</summary>
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get
@@ -389,13 +389,13 @@ Public Class Shrouds
     End Property
 
     ''<summary> Number of items in collection</summary>
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Count = m_objSrcSet.Count
         End Get
     End Property
 
-    Public ReadOnly Property Items() As Collection
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
@@ -405,7 +405,7 @@ Public Class Shrouds
     ''' The untyped counterpart of the _Shrouds.Item implementation. It returns the group without
     ''' casting.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroup
+    Public ReadOnly Property Item(ByVal vntIndexKey) As _IDataGroup Implements _IDataGroups.Item
         Get
             Item = m_objSrcSet.Item(vntIndexKey)
         End Get

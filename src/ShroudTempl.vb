@@ -54,8 +54,8 @@ Public Class ShroudTempl
             .EnumerationList = Nothing
         End With
         m_intGrp.AddItem(intItemDef, "wallThickness")
-        Dim objEL As ExchangerPackage.IEnumerationList
-        objEL = New ExchangerPackage.IEnumerationList
+        Dim objEL As IEnumerationList
+        objEL = New IEnumerationList
         objEL.Path = "ShroudType"
         ' Codes 1 and 2 are the values Shroud casts to ShroudType. Any other code is not in this
         ' list.
@@ -79,16 +79,16 @@ Public Class ShroudTempl
     End Sub
 #Region "Interface implementation"
 
-    Public Function AddGroupRef(ByVal intRef As ExchangerPackage.IGroupRef, Optional ByVal sKey As String = "") As ExchangerPackage.IGroupRef Implements ExchangerPackage._IDataGroupTemplate.AddGroupRef
+    Public Function AddGroupRef(ByVal intRef As IGroupRef, Optional ByVal sKey As String = "") As IGroupRef Implements _IDataGroupTemplate.AddGroupRef
         Return m_intGrp.AddGroupRef(intRef, sKey)
     End Function
 
-    Public Function AddItem(ByVal intItem As ExchangerPackage.IDataItemDef, Optional ByVal sKey As String = "") As ExchangerPackage.IDataItemDef Implements ExchangerPackage._IDataGroupTemplate.AddItem
+    Public Function AddItem(ByVal intItem As IDataItemDef, Optional ByVal sKey As String = "") As IDataItemDef Implements _IDataGroupTemplate.AddItem
         Return m_intGrp.AddItem(intItem, sKey)
     End Function
 
     ''<summary>Name of group template</summary>
-    Public Property GroupName() As String Implements ExchangerPackage._IDataGroupTemplate.GroupName
+    Public Property GroupName() As String Implements _IDataGroupTemplate.GroupName
         Get
             Return m_intGrp.GroupName
         End Get
@@ -98,39 +98,39 @@ Public Class ShroudTempl
     End Property
 
     ''<summary>count of group objects in template</summary>
-    Public ReadOnly Property GroupRefCount() As Integer Implements ExchangerPackage._IDataGroupTemplate.GroupRefCount
+    Public ReadOnly Property GroupRefCount() As Integer Implements _IDataGroupTemplate.GroupRefCount
         Get
             Return m_intGrp.GroupRefCount
         End Get
     End Property
 
     ''<summary>Return GroupRef by ordinal or by reference name</summary>
-    Public ReadOnly Property GroupRefs(ByVal Index) As ExchangerPackage.IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return m_intGrp.GroupRefs(Index)
         End Get
     End Property
 
     ''<summary>count of num data objects in template</summary>
-    Public ReadOnly Property ItemCount() As Integer Implements ExchangerPackage._IDataGroupTemplate.ItemCount
+    Public ReadOnly Property ItemCount() As Integer Implements _IDataGroupTemplate.ItemCount
         Get
             Return m_intGrp.ItemCount
         End Get
     End Property
 
     ''<summary>Return GroupDef by ordinal or by reference name</summary>
-    Public ReadOnly Property Item(ByVal Index) As ExchangerPackage.IDataItemDef Implements ExchangerPackage._IDataGroupTemplate.Item
+    Public ReadOnly Property Item(ByVal Index) As IDataItemDef Implements _IDataGroupTemplate.Item
         Get
             Item = m_intGrp.Item(Index)
         End Get
     End Property
 
     ''<summary>Reference back to the parent package</summary>
-    Public Property ParentPackage() As ExchangerPackage._ITemplatePackage Implements ExchangerPackage._IDataGroupTemplate.ParentPackage
+    Public Property ParentPackage() As _ITemplatePackage Implements _IDataGroupTemplate.ParentPackage
         Get
             ParentPackage = m_intGrp.ParentPackage
         End Get
-        Set(ByVal Value As ExchangerPackage._ITemplatePackage)
+        Set(ByVal Value As _ITemplatePackage)
             m_intGrp.ParentPackage = Value
         End Set
     End Property

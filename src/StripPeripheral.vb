@@ -167,7 +167,7 @@ Public Class SStripPeripheral
     ''' <summary>
     ''' The group's default indexer returns the list of subgroups of that name.
     ''' </summary>
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup(sGroupName)
         End Get
@@ -187,7 +187,7 @@ Public Class SStripPeripheral
         End Set
     End Property
 
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template
         End Get
@@ -198,16 +198,15 @@ Public Class SStripPeripheral
 
 
     ''' <summary>
-    ''' ContainerDataSet and DisplayName have no Implements clause, so callers need the class type
-    ''' to reach them.
+    ''' ContainerDataSet and DisplayName implement _IDataObject, so any reference reaches them.
     ''' </summary>
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get
@@ -379,13 +378,13 @@ Public Class SStripPeripherals
 		End Get
 	End Property
 
-	Public ReadOnly Property Items() As Collection
+	Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
 		Get
 			Items = m_objSrcSet.Items
 		End Get
 	End Property
 
-	Public ReadOnly Property Count() As Integer
+	Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
 		Get
 			Count = m_objSrcSet.Count
 		End Get
@@ -394,7 +393,7 @@ Public Class SStripPeripherals
 	''' <summary>
 	''' Untyped access by index or key returns the generic group.
 	''' </summary>
-	Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup
+	Public ReadOnly Property Item(ByVal vntIndexKey As Object) As _IDataGroup Implements _IDataGroups.Item
 		Get
 			Item = m_objSrcSet(vntIndexKey)
 		End Get
@@ -539,7 +538,7 @@ Public Class SStripPeripheralTempl
         End Get
     End Property
 
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             GroupRefs = m_intGrp.GroupRefs(Index)
         End Get

@@ -24,12 +24,12 @@ Public Class TieRods
     ''' A single property serves both interfaces, so both return the same Collection object from the
     ''' source set.
     ''' </summary>
-    Public ReadOnly Property Items() As Collection Implements DataObjects._TieRods.Items, DataObjects._IDataGroups.Items
+    Public ReadOnly Property Items() As Collection Implements DataObjects._IDataGroups.Items
         Get
             Return m_objSrcSet.Items
         End Get
     End Property
-    Public ReadOnly Property Count() As Integer Implements DataObjects._TieRods.Count, DataObjects._IDataGroups.Count
+    Public ReadOnly Property Count() As Integer Implements DataObjects._IDataGroups.Count
         Get
             Return m_objSrcSet.Count
         End Get

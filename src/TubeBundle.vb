@@ -90,7 +90,7 @@ Public Class TubeBundle
     ''' eSource selects which stored value is read or written and defaults to dsStdOrder. The same
     ''' pattern applies to every *Value property below.
     ''' </summary>
-    Public Property tubeODValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double Implements _TubeBundle.tubeODValue
+    Public Property tubeODValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double
         Get
             Return Me.m_var_tubeOD.Value(eSource)
         End Get
@@ -438,7 +438,7 @@ Public Class TubeBundle
     ' _IDataGroup
 
 
-    Public Property SourceGroup() As _IDataGroup Implements _IDataGroup.SourceGroup
+    Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
             Return m_objSrcGroup
         End Get
@@ -454,7 +454,7 @@ Public Class TubeBundle
         End Set
     End Property
 
-    Public Property RootGroup() As _IDataGroup Implements _IDataGroup.RootGroup
+    Public Property RootGroup() As _IDataGroup Implements _IDataObject.RootGroup
         Get
             ' TryCast yields Nothing when the source group does not implement _IDataObject, and
             ' the member access then throws NullReferenceException instead of an invalid cast.
@@ -481,7 +481,7 @@ Public Class TubeBundle
         End Set
     End Property
 
-    Public Property ParentGroup() As _IDataGroup Implements _IDataGroup.ParentGroup
+    Public Property ParentGroup() As _IDataGroup Implements _IDataObject.ParentGroup
         Get
             ' Parent links are stored on the source group, so the parent of this wrapper is
             ' whatever the source group reports.

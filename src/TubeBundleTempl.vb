@@ -517,7 +517,7 @@ Public Class TubeBundleTempl
   ''' This property has no Implements clause. It can only be reached through the TubeBundleTempl
   ''' type, not through the interface.
   ''' </summary>
-  Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+  Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
     Get
       Return m_intGrp.GroupRefs(Index)
     End Get

@@ -160,7 +160,7 @@ Public Class TubeLine
   ''' Returns the source group's sub-group set for the given name. This property is not part of any
   ''' interface.
   ''' </summary>
-  Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+  Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
     Get
       Return m_objSrcGroup(sGroupName)
     End Get
@@ -185,7 +185,7 @@ Public Class TubeLine
     End Set
   End Property
   
-  Public Property Template() As _IDataGroupTemplate
+  Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
     Get
       Return m_objSrcGroup.Template
     End Get
@@ -194,13 +194,13 @@ Public Class TubeLine
     End Set
   End Property
   
-  Public ReadOnly Property ContainerDataSet() As DataSet
+  Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
     Get
       Return m_intSrcGroupObj.ContainerDataSet
     End Get
   End Property
   
-  Public ReadOnly Property DisplayName() As String
+  Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
     Get
       Return m_intSrcGroupObj.DisplayName
     End Get

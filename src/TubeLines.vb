@@ -24,13 +24,13 @@ Public Class TubeLines
         End Get
 	End Property
 	
-	Public ReadOnly Property Items() As Collection Implements _TubeLines.Items
+	Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Items = m_objSrcSet.Items
         End Get
 	End Property
 	
-	Public ReadOnly Property Count() As Integer Implements _TubeLines.Count
+	Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Count = m_objSrcSet.Count
         End Get

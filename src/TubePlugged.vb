@@ -38,7 +38,7 @@ Public Class TubePlugged
     ''' eSource selects which data source is read or written, defaulting to dsStdOrder. The value
     ''' converts to Integer at run time because Option Strict is off.
     ''' </summary>
-    Public Property TubeLineIndexValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer Implements _TubePlugged.TubeLineIndexValue
+    Public Property TubeLineIndexValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer
         Get
             TubeLineIndexValue = m_var_TubeLineIndex.Value(eSource)
         End Get

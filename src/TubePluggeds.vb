@@ -11,7 +11,7 @@ Public Class TubePluggeds
 	Implements _IDGSSpecialisation
 	Implements _IDataGroups
 	
-	Private m_objSrcSet As _IDataGroups
+	Private m_objSrcSet As IDataGroups
 	
 	''' <summary>
 	''' Returns the same object as Item, converted at run time to _TubePlugged. A stored group that
@@ -23,13 +23,13 @@ Public Class TubePluggeds
         End Get
 	End Property
 	
-    Public ReadOnly Property Items() As Collection Implements _TubePluggeds.Items
+    Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get
             Items = m_objSrcSet.Items
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer Implements _TubePluggeds.Count
+    Public ReadOnly Property Count() As Integer Implements _IDataGroups.Count
         Get
             Count = m_objSrcSet.Count
         End Get

@@ -168,7 +168,7 @@ Public Class TubeRegion
         End Set
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return m_objSrcGroup.SubGroupList(sGroupName)
         End Get
@@ -195,7 +195,7 @@ Public Class TubeRegion
     End Property
 
 
-    Public Property Template As _IDataGroupTemplate
+    Public Property Template As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -208,13 +208,13 @@ Public Class TubeRegion
 #End Region
 #Region "Interface _IDataObject (continued)"
 
-    Public ReadOnly Property ContainerDataSet As DataSet
+    Public ReadOnly Property ContainerDataSet As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName As String
+    Public ReadOnly Property DisplayName As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

@@ -79,7 +79,7 @@ Public Class TubeRow
         End Set
     End Property
 
-    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             ' Looks up a child group set by name through the source group's default indexer.
             Return m_objSrcGroup(sGroupName)
@@ -106,7 +106,7 @@ Public Class TubeRow
 
 
 #Region "LINK_TO_TEMPLATE"
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return m_objSrcGroup.Template
         End Get
@@ -116,12 +116,12 @@ Public Class TubeRow
     End Property
 #End Region
 #Region "LINK_TO_IDATAOBJECT"
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return m_intSrcGroupObj.DisplayName
         End Get

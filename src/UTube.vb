@@ -74,7 +74,7 @@ Public Class UTube
             TryCast(Me.m_objSrcGroup, _IDataObject).ParentGroup = Value
         End Set
     End Property
-    Default Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups
+    Default Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
             Return Me.m_objSrcGroup(sGroupName)
         End Get
@@ -96,7 +96,7 @@ Public Class UTube
             Me.m_objSrcGroup.Tag = Value
         End Set
     End Property
-    Public Property Template() As _IDataGroupTemplate
+    Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Return Me.m_objSrcGroup.Template
         End Get
@@ -105,12 +105,12 @@ Public Class UTube
         End Set
     End Property
 #End Region
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return Me.m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return Me.m_intSrcGroupObj.DisplayName
         End Get
@@ -217,6 +217,6 @@ Public Class UTube
     Public Event CreatedSubGroup(ByRef intParent As _IDataGroup, ByRef intNewGroup As _IDataGroup) Implements _IDataGroup.CreatedSubGroup
     Public Event DeletingSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletingSubGroup
     Public Event DeletedSubGroup(ByRef intParent As _IDataGroup, ByRef sSubGroupID As String) Implements _IDataGroup.DeletedSubGroup
-    Private Event ReleaseMe As _IDataGroup.FreeMeEventHandler
+    Private Event ReleaseMe As _IDataGroup.FreeMeEventHandler Implements _IDataGroup.FreeMe
 
 End Class

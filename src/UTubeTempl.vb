@@ -55,7 +55,7 @@ Public Class UTubeTempl
             Return Me.m_intGrp.GroupRefCount
         End Get
     End Property
-    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Return Me.m_intGrp.GroupRefs(Index)
         End Get

@@ -152,7 +152,7 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
         End Set
     End Property
 
-    Property Template() As _IDataGroupTemplate Implements _IDataObject.Template
+    Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
             Template = m_objSrcGroup.Template
         End Get
@@ -165,13 +165,13 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
     ''' This has no Implements clause, so it is reachable only through this class, not through an
     ''' interface.
     ''' </summary>
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             ContainerDataSet = m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             DisplayName = m_intSrcGroupObj.DisplayName
         End Get
@@ -368,7 +368,7 @@ Public Class VerticalBSPlateTempl : Implements _IDataGroupTemplate
     ''' <summary>
     ''' This is not part of _IDataGroupTemplate, so it is reachable only through this class.
     ''' </summary>
-    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef
+    Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             GroupRefs = m_intGrp.GroupRefs(Index)
         End Get

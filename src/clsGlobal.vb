@@ -1,5 +1,10 @@
 Public Class clsGlobal
     ''' <summary>
+    ''' Starts the message of an exception that need not stop the caller.
+    ''' </summary>
+    Public Const gsNON_FATAL_PREFIX As String = "NON-FATAL: "
+
+    ''' <summary>
     ''' csmGetElements searches all descendants and keeps only direct children. csmChildNodes scans
     ''' only direct children by exact name.
     ''' </summary>

@@ -21,7 +21,7 @@ Public Class IDataObject
         End Get
     End Property
 
-    Public ReadOnly Property DisplayName() As String
+    Public ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
             Return ""
         End Get
@@ -51,7 +51,7 @@ Public Class IDataObject
         End Set
     End Property
 
-    Public ReadOnly Property ContainerDataSet() As DataSet
+    Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
             Return Nothing
         End Get
