@@ -58,7 +58,7 @@ Public Class DataSet
     Public Sub DeleteDataGroup(ByVal sID As String)
         'Delete Data Group from Current DataSet
 
-        Dim m_intSrcGrp As IDataGroup
+        Dim m_intSrcGrp As _IDataGroup
 
         'First of all get the group
         m_intSrcGrp = m_objGroups.Item(sID)
@@ -77,7 +77,7 @@ Public Class DataSet
 
         Dim strParts() As String
         Dim strGrpID As String
-        Dim intGrp As IDataGroup
+        Dim intGrp As _IDataGroup
 
         ' Example: "\B1\CentrePosition" becomes "B1\CentrePosition", with parts "B1" and
         ' "CentrePosition". The top group "\B1" is found here and "CentrePosition" is passed to
@@ -260,12 +260,12 @@ Public Class DataSet
         Dim FragOutput As XmlDocumentFragment
         Dim FragDataGroup As XmlElement
         Dim DataGroup As _IDataObject
-        Dim intSrcGrp As IDataGroup
+        Dim intSrcGrp As _IDataGroup
 
         FragOutput = XMLDoc.CreateDocumentFragment
         For Each DataGroup In m_objGroups.Items
-            ' Throws InvalidCastException if a stored group is not an IDataGroup.
-            intSrcGrp = CType(DataGroup, IDataGroup)
+            ' Throws InvalidCastException if a stored group is not an _IDataGroup.
+            intSrcGrp = CType(DataGroup, _IDataGroup)
             FragDataGroup = XMLDoc.CreateElement("Group")
             FragDataGroup.SetAttribute("Name", DataGroup.ObjectName)
             ' Example: "\B1" is written as "B1". LoadXML restores the prefix through

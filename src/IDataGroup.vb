@@ -137,8 +137,8 @@ Public Class IDataGroup
 
     Public Function FindObject(ByVal sID As String) As _IDataObject Implements _IDataGroup.FindObject
         Dim sParts() As String
-        Dim objSet As IDataGroups
-        Dim objGrp As IDataGroup
+        Dim objSet As _IDataGroups
+        Dim objGrp As _IDataGroup
         Dim sRessid As String
         ' pass to the parent dataset
         If Left(sID, 1) = "\" Then
@@ -162,7 +162,7 @@ Public Class IDataGroup
                     ' The match is on the end of the ID, and the first group that matches wins.
                     sParts(1) = "\" + sParts(1)
                     For Each objGrp In objSet.Items
-                        If Right(objGrp.ID, Len(sParts(1))) = sParts(1) Then
+                        If Right(TryCast(objGrp, _IDataObject).ID, Len(sParts(1))) = sParts(1) Then
                             FindObject = objGrp
                             Exit For
                         End If
@@ -362,7 +362,7 @@ Public Class IDataGroup
 
     Public Function CanDeleteSubGroup(ByVal sGroupName As String) As Boolean Implements _IDataGroup.CanDeleteSubGroup
         Dim objRef As IGroupRef
-        Dim objSet As IDataGroups
+        Dim objSet As _IDataGroups
 
         objRef = m_intGrpTemplate(sGroupName)
         objSet = m_dctSubGroupSets.Item(sGroupName)

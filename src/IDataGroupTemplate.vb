@@ -48,21 +48,21 @@ Public Class IDataGroupTemplate
     Public ReadOnly Property GroupRefs(ByVal Index) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
             Dim intItem As Object
-            ' Integer or Short indexes are positions counted from zero, found by walking the
-            ' collection. Any other type goes to Collection.Item as a key, which throws if the key
+            ' Integer or Short indexes are positions counted from one, as in Item, found by walking
+            ' the collection. Any other type goes to Collection.Item as a key, which throws if the key
             ' is absent.
             If TypeOf Index Is Integer Or TypeOf Index Is Short Then
                 'Indexing...
-                If Index < 0 Or Index > m_colSubGroups.Count Then
-                    Throw New ArgumentException("Invalid index; cannot be below zero or above the group ref count." & vbNewLine & _
+                If Index < 1 Or Index > m_colSubGroups.Count Then
+                    Throw New ArgumentException("Invalid index; cannot be below one or above the group ref count." & vbNewLine & _
                                                 "Index was: " & Index & vbNewLine & _
                                                 "Group ref count was: " & m_colSubGroups.Count)
                 Else
                     intItem = Nothing
                     ' Index is counted down as the walk proceeds, and intItem holds the entry
-                    ' reached when it hits zero. Index 0 therefore gives the first entry.
+                    ' reached when it hits one. Index 1 therefore gives the first entry.
                     For Each intItem In m_colSubGroups
-                        If Index = 0 Then
+                        If Index = 1 Then
                             Exit For
                         Else
                             Index = Index - 1

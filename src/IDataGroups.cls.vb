@@ -38,7 +38,7 @@ Public Class IDataGroups
     End Function
 
     Public Function Exists(ByVal sKey As String) As Boolean Implements _IDataGroups.Exists
-        Exists = True
+        Exists = _Collection.Contains(sKey)
     End Function
 
     Public Sub Remove(ByVal vntIndexKey As Object) Implements _IDataGroups.Remove

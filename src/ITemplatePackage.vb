@@ -1,15 +1,9 @@
 ''' <summary>
-''' Collection of group templates. Each construction also reads the system decimal and thousands
-''' separators into the globals.
+''' Collection of group templates. Each construction also reads the current culture's decimal and
+''' thousands separators into the globals.
 ''' </summary>
 Public Class ITemplatePackage
     Implements _ITemplatePackage
-
-    ''' <summary>
-    ''' ANSI call that reads a value from the [intl] section. It fills the passed string buffer in
-    ''' place and ends the value with a null character.
-    ''' </summary>
-    Private Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32) As Int32
 
     Private _Collection As Collection
     Private m_sTemplateName As String
@@ -101,32 +95,12 @@ Public Class ITemplatePackage
     End Sub
 
     Private Sub Class_Initialize_Renamed()
-        Dim cq As String
-        Dim dq As String
-
-        'get decimal point separator
-        dq = New String(" "c, 255)
-        GetProfileString("intl", "sDecimal", ".", dq, 256)
-        ' Trim spaces from the string returned.
-        dq = Trim(dq)
-        ' Trim removes only spaces, which leaves the value followed by its null terminator;
-        ' dropping the last character removes that null. Example: "." & vbNullChar & 253 spaces
-        ' gives ".".
-        dq = Left(dq, Len(dq) - 1)
-
-        cq = New String(" "c, 255)
-        GetProfileString("intl", "sThousand", ",", cq, 256)
-        cq = ProcessNullTermSting(cq)
-        ' A separator that is a single space is kept as is rather than trimmed to empty. Any other
-        ' value is trimmed, then cut to its first character.
-        If cq <> " " Then
-            cq = Trim(cq)
-        End If
-        cq = Left(cq, 1)
-
-        ' These are global values, so the last package constructed decides them.
-        gobGlobals.gsDecimalPoint = dq
-        gobGlobals.gsThousandSep = cq
+        ' The user's number format is the current culture's. These are global values, so the last
+        ' package constructed decides them.
+        With Globalization.CultureInfo.CurrentCulture.NumberFormat
+            gobGlobals.gsDecimalPoint = .NumberDecimalSeparator
+            gobGlobals.gsThousandSep = .NumberGroupSeparator
+        End With
     End Sub
 
     Public Sub New()

@@ -43,8 +43,7 @@ Public Class ITemplatePackages
     End Property
 
     Public Function Exists(ByVal sPackageName As String) As Boolean
-        Exists = True
-        Exists = False
+        Exists = _Collection.Contains(sPackageName)
     End Function
 
     ''' <summary>
