@@ -22,7 +22,7 @@ Public Class RodLine
 	''' <summary>
 	''' Nothing until MakeFromTemplate has run. Setting SourceGroup alone does not fill it.
 	''' </summary>
-	Public ReadOnly Property CentrePosition As _CentrePosition
+	Public ReadOnly Property CentrePosition As _CentrePositions
 		Get
 			CentrePosition = m_grpset_CentrePosition
 		End Get

@@ -9,8 +9,8 @@ Public Class DummyTubeLines
     Private m_objSrcSet As IDataGroups
 
     ''' <summary>
-    ''' Items, Count and Item are not interface-bound, so callers holding only _IDataGroups
-    ''' cannot reach them.
+    ''' Items, Count and Item implement _IDataGroups, so callers holding only that interface reach
+    ''' them.
     ''' </summary>
     Public ReadOnly Property Items() As Collection Implements _IDataGroups.Items
         Get

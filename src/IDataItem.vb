@@ -138,9 +138,12 @@ Friend Class IDataItem
             Dim vOldVal As Object = Nothing
             Dim sStrVal As String
             Dim sngStrVal As Single
-            ' Only values above dsStdOrder are rejected here.
+            ' Only values above dsStdOrder are rejected here. A composite source writes the user's
+            ' value, the first slot that both orders read.
             If eSource > _IDataItem.eDataSource.dsStdOrder Then
                 Throw New ArgumentException("Illegal Source value")
+            ElseIf eSource >= _IDataItem.eDataSource.dsUserThenEngine Then
+                eSource = _IDataItem.eDataSource.dsUser
             End If
 
             ' The old value is read before the slot is overwritten, so handlers get the true

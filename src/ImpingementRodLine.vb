@@ -78,8 +78,8 @@ Public Class ImpingementRodLine
     End Property
 
     ''' <summary>
-    ''' Not part of any interface; it reaches sub-group sets by name through the source group's
-    ''' default property.
+    ''' Implements _IDataGroup.SubGroupList; it reaches sub-group sets by name through the source
+    ''' group's default property.
     ''' </summary>
     Public ReadOnly Property SubGroupList(ByVal sGroupName) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get

@@ -183,6 +183,7 @@ Public Class LongitudinalBaffle
             Return m_intSrcGroupObj.ID
         End Get
         Set(ByVal Value As String)
+            m_intSrcGroupObj.ID = Value
         End Set
     End Property
 

@@ -30,10 +30,10 @@ Public Class SealingRodLine
         End Set
     End Property
     '
-    Public ReadOnly Property CentrePosition() As _CentrePosition
+    Public ReadOnly Property CentrePosition() As _CentrePositions
         Get
             ' This is Nothing until MakeFromTemplate has connected the CentrePosition set.
-            Return (CType(Me.m_grpset_CentrePosition, _CentrePosition))
+            Return Me.m_grpset_CentrePosition
         End Get
     End Property
     '

@@ -21,8 +21,7 @@ Public Class TieRods
         End Get
     End Property
     ''' <summary>
-    ''' A single property serves both interfaces, so both return the same Collection object from the
-    ''' source set.
+    ''' Returns the source set's own Collection object.
     ''' </summary>
     Public ReadOnly Property Items() As Collection Implements DataObjects._IDataGroups.Items
         Get

@@ -514,8 +514,7 @@ Public Class TubeBundleTempl
   End Property
   
   ''' <summary>
-  ''' This property has no Implements clause. It can only be reached through the TubeBundleTempl
-  ''' type, not through the interface.
+  ''' Implements _IDataGroupTemplate.GroupRefs, the interface's default member.
   ''' </summary>
   Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
     Get

@@ -157,8 +157,7 @@ Public Class TubeLine
   End Property
   
   ''' <summary>
-  ''' Returns the source group's sub-group set for the given name. This property is not part of any
-  ''' interface.
+  ''' Returns the source group's sub-group set for the given name, for _IDataGroup.SubGroupList.
   ''' </summary>
   Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
     Get

@@ -162,8 +162,7 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
     End Property
 
     ''' <summary>
-    ''' This has no Implements clause, so it is reachable only through this class, not through an
-    ''' interface.
+    ''' Implements _IDataObject.ContainerDataSet.
     ''' </summary>
     Public ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
@@ -366,7 +365,7 @@ Public Class VerticalBSPlateTempl : Implements _IDataGroupTemplate
     End Property
 
     ''' <summary>
-    ''' This is not part of _IDataGroupTemplate, so it is reachable only through this class.
+    ''' Implements _IDataGroupTemplate.GroupRefs, the interface's default member.
     ''' </summary>
     Public ReadOnly Property GroupRefs(ByVal Index As Object) As IGroupRef Implements _IDataGroupTemplate.GroupRefs
         Get
