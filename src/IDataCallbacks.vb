@@ -3,15 +3,15 @@ Imports DORLAZAInterfacesVB._IDataCallbackSource
 Imports DORLAZAInterfacesVB._IDataItem
 
 ''' <summary>
-''' Both handler methods have empty bodies, so a value-changed or free notification sent here has no
-''' effect.
+''' A caller's item handler inherits this class and overrides the notifications it wants; the
+''' methods it leaves alone do nothing.
 ''' </summary>
-Public Class IDataCallbackHandler
+Public MustInherit Class IDataCallbackHandler
 
-    Public Sub ValueModified(ByVal intSource As _IDataItem, ByVal vPrevValue As Object, ByVal vNewValue As Object, ByVal eSource As _IDataItem.eDataSource)
+    Public Overridable Sub ValueModified(ByVal intSource As _IDataItem, ByVal vPrevValue As Object, ByVal vNewValue As Object, ByVal eSource As _IDataItem.eDataSource)
     End Sub
 
-    Public Sub FreeSource(ByVal intSource As _IDataItem)
+    Public Overridable Sub FreeSource(ByVal intSource As _IDataItem)
     End Sub
 End Class
 

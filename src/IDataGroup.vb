@@ -414,7 +414,7 @@ Public Class IDataGroup
 
         ' Listeners are told before the callback helper is dropped. After Free, adding or removing
         ' a handler fails.
-        m_objCBHandler.TriggerCallback(IGroupCallbackSource.eGroupCallbackTypes.gctDeletingSubObject, Me, Nothing)
+        m_objCBHandler.TriggerCallback(IGroupCallbackSource.eGroupCallbackTypes.gctFreeMe, Me, Nothing)
         RaiseEvent FreeMe(Me)
         m_objCBHandler = Nothing
 

@@ -1,18 +1,19 @@
 ''' <summary>
-''' Every method is empty, so calling any of them has no effect.
+''' A caller's group handler inherits this class and overrides the notifications it wants; the
+''' methods it leaves alone do nothing.
 ''' </summary>
-Public Class IGroupCallbackHandler
+Public MustInherit Class IGroupCallbackHandler
 
-    Public Sub SubGroupAdded(intSource As IDataGroup, intSubObject As _IDataObject)
+    Public Overridable Sub SubGroupAdded(intSource As IDataGroup, intSubObject As _IDataObject)
     End Sub
 
-    Public Sub SubGroupDeleting(intSource As IDataGroup, intSubObject As _IDataObject)
+    Public Overridable Sub SubGroupDeleting(intSource As IDataGroup, intSubObject As _IDataObject)
     End Sub
 
-    Public Sub SubGroupDeleted(intSource As IDataGroup, sSubObjectID As String)
+    Public Overridable Sub SubGroupDeleted(intSource As IDataGroup, sSubObjectID As String)
     End Sub
 
-    Public Sub FreeSource(intSource As IDataGroup)
+    Public Overridable Sub FreeSource(intSource As IDataGroup)
     End Sub
 
 End Class

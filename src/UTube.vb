@@ -209,7 +209,7 @@ Public Class UTube
         RaiseEvent DeletingSubGroup(intParent, sSubGroupID)
     End Sub
 
-    Private Sub m_objSrcGroup_FreeMe(ByRef intGroup As _IDataGroup)
+    Private Sub m_objSrcGroup_FreeMe(ByRef intGroup As _IDataGroup) Handles m_objSrcGroup.FreeMe
         RaiseEvent ReleaseMe(intGroup)
     End Sub
 
