@@ -52,6 +52,16 @@ Public Class PartTests
     End Sub
 
     <Fact>
+    Public Sub TemplateGroupRefsCountFromOne()
+        Dim templ = NewExchanger(New DataSet).Template
+        Assert.Equal("Shell", templ(1).GroupName)
+        Assert.Equal("RearHead", templ(templ.GroupRefCount).GroupName)
+        Assert.Equal("TubeBundle", templ("TubeBundle").GroupName)
+        Assert.Throws(Of ArgumentException)(Function() templ(0))
+        Assert.Throws(Of ArgumentException)(Function() templ(templ.GroupRefCount + 1))
+    End Sub
+
+    <Fact>
     Public Sub RepeatedPartsStayWithinTheirLimits()
         Dim ds As New DataSet
         Dim hx = NewExchanger(ds)
