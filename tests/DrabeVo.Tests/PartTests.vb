@@ -92,6 +92,9 @@ Public Class PartTests
         Assert.Equal(20, bundle.SubGroupList("TieRod").Count)
         Assert.IsType(Of TieRod)(bundle.TieRod(20))
         Assert.False(bundle.CanCreateSubGroup("TieRod"))
+        bundle.CreateSubGroup("BaffDrainNotch")
+        Assert.IsType(Of BaffDrainNotch)(bundle.BaffDrainNotch(1))
+        Assert.False(bundle.CanCreateSubGroup("BaffDrainNotch"))
 
         ' Sealing rod lines hold the CentrePosition set, one per end.
         bundle.CreateSubGroup("SealingRodLine")
