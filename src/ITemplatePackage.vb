@@ -15,22 +15,6 @@ Public Class ITemplatePackage
         End Get
     End Property
 
-
-    ''' <summary>
-    ''' Returns the text before the first null character, or the whole string if there is none.
-    ''' Example: "ab" &amp; vbNullChar &amp; "   " gives "ab". The position is held in Int16, so
-    ''' input must be shorter than 32768 characters.
-    ''' </summary>
-    Private Function ProcessNullTermSting(ByRef sNTermStr As String) As String
-        Dim sTmp As String
-        Dim intNullPos As Int16
-        sTmp = sNTermStr
-        intNullPos = InStr(sTmp, vbNullChar)
-        If intNullPos > 0 Then
-            sTmp = Left(sTmp, intNullPos - 1)
-        End If
-        ProcessNullTermSting = sTmp
-    End Function
     ''' <summary>
     ''' Always returns a new generic IDataGroup, whatever name is passed.
     ''' </summary>
