@@ -13,7 +13,7 @@ Public Class DataSet
 
         intPHandler = New TemplatePackageHandler
         m_objTempl = intPHandler.MakeTemplatePackage(sTemplateName)
-        m_objTempl.HandlerName = sHandlerName
+        If Not m_objTempl Is Nothing Then m_objTempl.HandlerName = sHandlerName
 
         ' Cached under the package's own TemplatePackageName. CreateDataGroup looks it up by the
         ' requested name, so the two must match for the cache to be used.

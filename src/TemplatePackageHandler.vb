@@ -11,13 +11,11 @@ Public Class TemplatePackageHandler
         Dim intPack As _ITemplatePackage
         Dim intTempl As _IDataGroupTemplate
         intPack = New ExchangerPackage()
-        intPack.TemplatePackageName = "Exchanger"
-        ' The package name is always "Exchanger", so a second call on the same handler throws
-        ' ArgumentException for the duplicate key.
-        m_objPackages.Add(intPack.TemplatePackageName, intPack)
+        intPack.TemplatePackageName = sPackageName
+        ' A later call for a name already made replaces the earlier package in both lists.
+        m_objPackages(intPack.TemplatePackageName) = intPack
         For Each intTempl In intPack.Items
-            ' Two templates with the same GroupName also throw ArgumentException here.
-            m_objTemplates.Add(intTempl.GroupName, intPack)
+            m_objTemplates(intTempl.GroupName) = intPack
         Next
         Return intPack
     End Function
