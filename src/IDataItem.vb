@@ -329,12 +329,13 @@ Friend Class IDataItem
                 Case Is = IDataItemDef.eDataObjectType.dotString
                     Me.Value(eSrc) = vValue
                 Case Is = IDataItemDef.eDataObjectType.dotEnumeration
-                    Me.Value(eSrc) = vValue
+                    ' MakeXMLContent writes the item's Text, so it is looked up as Text here.
+                    Me.Value(eSrc) = Me.m_intItemDef.EnumerationList.IndexOfText(vValue)
                 Case Is = IDataItemDef.eDataObjectType.dotInteger
                     'Integer values are never sourced.
                     'ANy 'source' attribute defined in previous releases is ignored. 
                     'The only DefValue ever used is eDefault (0)...
-                    Me.Value(eSrc) = CType(IIf(IsNumeric(vValue), CShort(vValue), vValue), Integer)
+                    Me.Value(eSrc) = If(IsNumeric(vValue), CType(CShort(vValue), Integer), vValue)
                 Case Is = IDataItemDef.eDataObjectType.dotSingle
                     'Singles are stored as strings; enforce dec pt...
 

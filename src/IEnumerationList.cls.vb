@@ -109,7 +109,7 @@ Public Class IEnumerationList
 			If IsNumeric(vntIndexKey) Then
 				Dim i As Short
 				For i = 1 To _Collection.Count
-					If _Collection.Item(i).Index = vntIndexKey Then
+					If Not IsNothing(_Collection.Item(i).Index) AndAlso _Collection.Item(i).Index = vntIndexKey Then
                         Item = _Collection.Item(i)
                         Exit Property
                     End If

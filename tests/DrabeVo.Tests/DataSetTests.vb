@@ -77,4 +77,39 @@ Public Class DataSetTests
         Assert.Equal(0, ds.DataGroups.Count)
     End Sub
 
+    <Fact>
+    Public Sub PackagesAreKeptUnderTheRequestedName()
+        Dim ds As New DataSet
+        NewExchanger(ds, "HX1")
+        ds.CreateDataGroup("Exchanger", "P1", "Plant")
+        ds.CreateDataGroup("Exchanger", "P2", "Plant")
+        Assert.True(ds.Templates.Exists("Plant"))
+        Assert.Equal(2, ds.Templates.Count)
+
+        Dim handler As _ITemplatePackageHandler = New TemplatePackageHandler
+        handler.MakeTemplatePackage("Exchanger")
+        Assert.Equal("Exchanger", handler.MakeTemplatePackage("Exchanger").TemplatePackageName)
+    End Sub
+
+    <Fact>
+    Public Sub EnumerationValuesKeepTheirEntry()
+        Dim list As New IEnumerationList
+        list.Add("Unset")
+        list.Add("Zero", "z", 0)
+        Assert.Equal("Zero", list(0).Text)
+
+        Dim sFile = IO.Path.GetTempFileName()
+        Try
+            Dim ds As New DataSet
+            Dim shell As HXShell = NewExchanger(ds, "HX1").HXShell
+            shell.Template.Item("shellType").EnumerationList.Add("Large kettle", "shltL", 11)
+            shell.shellTypeValue(eUser) = 11
+            ds.SaveXML(sFile)
+            Assert.True(ds.LoadXML(sFile))
+            Assert.Equal(11, CInt(CType(ds.FindObject("\HX1"), Exchanger).HXShell.shellTypeValue(eUser)))
+        Finally
+            IO.File.Delete(sFile)
+        End Try
+    End Sub
+
 End Class
