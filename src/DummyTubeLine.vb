@@ -141,6 +141,7 @@ Public Class DummyTubeLine
             ' InvalidCastException here. Every member below dereferences these fields, so each
             ' throws NullReferenceException until a source is set.
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
 
         End Set
     End Property
@@ -275,9 +276,9 @@ Public Class DummyTubeLine
 
 
     ''' <summary>
-    ''' This must run after the source group holds its items and sub-groups, and it is only
-    ''' called from MakeFromTemplate. Until then outsideDiameter and CentrePosition return
-    ''' Nothing, so a group filled only through LoadXML never gets them connected. The keys
+    ''' This must run after the source group holds its items and sub-groups: it is called from
+    ''' MakeFromTemplate, or when an already built group is assigned to SourceGroup. Until then
+    ''' outsideDiameter and CentrePosition return Nothing. The keys
     ''' "outsideDiameter" and "CentrePosition" must match those added in DummyTubeLineTempl. The
     ''' sub-group list must be a CentrePositions, or the CType throws InvalidCastException.
     ''' </summary>
@@ -380,9 +381,14 @@ Public Class DummyTubeLine
     ''' <remarks>
     ''' </remarks>
     Public Sub Free() Implements _IDataGroup.Free
-        ' Only the source is freed. This wrapper keeps its own references to the source, the
-        ' item and the sub-group list, and they still point at the freed objects.
+        ' The source is freed first, so its FreeMe still reaches this wrapper's listeners. Then
+        ' the wrapper lets go of the source, the item and the sub-group list.
         m_objSrcGroup.Free()
+        m_objSrcGroup = Nothing
+        m_intSrcGroupObj = Nothing
+        m_intSrcGroupCBS = Nothing
+        m_var_outsideDiameter = Nothing
+        m_grpset_CentrePosition = Nothing
     End Sub
 
     Public Sub SetSubGroupCount(ByVal sGroupName As String, ByVal iCount As Integer) Implements _IDataGroup.SetSubGroupCount

@@ -228,8 +228,8 @@ Public Class IDataGroup
         Next i
         ' now move down any group refs
         Try
-            ' An exception from any group ref ends this loop without being reported, and the refs
-            ' after it get no set.
+            ' An exception from any group ref is passed on, so the caller never gets a group whose
+            ' later refs have no set.
             For ii = 1 To objTempl.GroupRefCount
                 With objTempl(ii)
                     iGrpCnt = .AutoMakeCount
@@ -249,6 +249,7 @@ Public Class IDataGroup
                 End With
             Next
         Catch excError As Exception
+            Throw
 
         End Try
 

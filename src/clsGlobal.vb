@@ -52,7 +52,6 @@ Public Class clsGlobal
         Dim intNodes As System.Xml.XmlNodeList
         Dim intNode As System.Xml.XmlNode
         getChildElementsByTagName = Nothing
-        eSearchMode = eChildElementSearchMode.csmChildNodes
         Select Case eSearchMode
             Case eChildElementSearchMode.csmGetElements
                 ' GetElementsByTagName returns matches at any depth, so the parent check below
