@@ -23,7 +23,7 @@ Public Class TubeVibration
 
     ''' <summary>
     ''' These are Nothing until sb_ConnectSpecialRefs runs. They may refer to the items of a
-    ''' previous source if SourceGroup is reassigned afterwards.
+    ''' previous source if SourceGroup is later set to an unbuilt group or Nothing.
     ''' </summary>
     Private m_var_TubeLineIndex As IDataItem
     Private m_var_VibrationTubeIndex As IDataItem
@@ -47,7 +47,7 @@ Public Class TubeVibration
 
     ''' <summary>
     ''' Reads and writes go through the cached item, so this throws NullReferenceException before
-    ''' MakeFromTemplate has connected the items.
+    ''' MakeFromTemplate or assigning a built group has connected the items.
     ''' </summary>
     Public Property TubeLineIndexValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Integer
         Get
@@ -119,7 +119,8 @@ Public Class TubeVibration
     End Property
 
     ''' <summary>
-    ''' Returns the cached first CentrePosition subgroup. It is Nothing before MakeFromTemplate.
+    ''' Returns the cached first CentrePosition subgroup. It is Nothing until MakeFromTemplate runs
+    ''' or a built group is assigned.
     ''' </summary>
     Public ReadOnly Property CentrePosition() As _CentrePosition Implements _TubeVibration.CentrePosition
         Get
@@ -134,11 +135,12 @@ Public Class TubeVibration
         Set(ByVal Value As _IDataGroup)
             ' All three fields hold the same object under different interfaces. The source must
             ' implement _IDataObject and _IGroupCallbackSource as well, or the implicit
-            ' conversions below throw InvalidCastException. The cached items are not refreshed
-            ' here; they are only reconnected by MakeFromTemplate.
+            ' conversions below throw InvalidCastException. The cached items are reconnected
+            ' here only for a built group (Template set); otherwise MakeFromTemplate does it.
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

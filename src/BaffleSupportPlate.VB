@@ -121,6 +121,7 @@ Public Class BaffleSupportPlate
          'get interface and delegate to this
          m_intSrcGroupObj = m_objSrcGroup
          m_intSrcGroupCBS = m_objSrcGroup
+         If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
 
       End Set
    End Property

@@ -3,7 +3,7 @@ Imports ExchangerPackage
 ''' <summary>
 ''' Typed view over a generic data group. Every member forwards to the source group, so SourceGroup
 ''' must be set before any other member is used. The typed item properties stay Nothing until
-''' MakeFromTemplate has run.
+''' MakeFromTemplate has run or a built group is assigned.
 ''' </summary>
 Public Class BundleRunner
     Implements _BundleRunner, _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -35,9 +35,9 @@ Public Class BundleRunner
 
     ''' <summary>
     ''' Binds the typed fields to the source group's items by the keys that BundleRunnerTempl
-    ''' registers. Renaming a key in the template breaks the lookup here. This runs only from
-    ''' MakeFromTemplate, so assigning a new SourceGroup leaves the fields pointing at whatever they
-    ''' were bound to before.
+    ''' registers. Renaming a key in the template breaks the lookup here. This runs from
+    ''' MakeFromTemplate and on assigning a built SourceGroup; an unbuilt group or Nothing leaves
+    ''' the fields pointing at whatever they were bound to before.
     ''' </summary>
     Private Sub sb_ConnectSpecialRefs()
         m_var_RunnerType = m_objSrcGroup.Items("RunnerType")
@@ -141,6 +141,7 @@ Public Class BundleRunner
             m_objSrcGroup = RHS
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -104,6 +104,7 @@ Public Class CentrePosition
             ' and _IGroupCallbackSource. A Nothing group gives Nothing for all three fields.
             m_intSrcGroupObj = CType(Me.m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(Me.m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 
@@ -259,6 +260,7 @@ Public Class CentrePosition
 
     Public Sub LoadXML(ByRef intElement As System.Xml.XmlElement) Implements _IDataObject.LoadXML
         m_intSrcGroupObj.LoadXML(intElement)
+        sb_ConnectSpecialRefs()
     End Sub
 
     Public Function MakeXMLContent(ByRef XMLDoc As System.Xml.XmlDocument) _

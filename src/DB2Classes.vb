@@ -2,7 +2,8 @@ Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Wraps a source data group and passes all work on to it, so every member except SourceGroup needs
-''' SourceGroup set first. CentrePosition also needs MakeFromTemplate to have run.
+''' SourceGroup set first. CentrePosition also needs MakeFromTemplate to have run or a built
+''' group to be assigned.
 ''' </summary>
 Public Class RodLine
 	Implements _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -20,7 +21,7 @@ Public Class RodLine
 	Dim m_intSrcGroupObj As _IDataObject
 	Dim m_intSrcGroupCBS As _IGroupCallbackSource
 	''' <summary>
-	''' Nothing until MakeFromTemplate has run. Setting SourceGroup alone does not fill it.
+	''' Nothing until MakeFromTemplate has run or a built group is assigned to SourceGroup.
 	''' </summary>
 	Public ReadOnly Property CentrePosition As _CentrePositions
 		Get
@@ -40,6 +41,7 @@ Public Class RodLine
 			' together.
 			m_intSrcGroupObj = m_objSrcGroup
 			m_intSrcGroupCBS = m_objSrcGroup
+			If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
 		End Set
 	End Property
 	Public Property RootGroup As _IDataGroup Implements _IDataObject.RootGroup

@@ -3,7 +3,7 @@ Option Explicit On
 ''' <summary>
 ''' Typed wrapper around a generic source group. Every member forwards to m_objSrcGroup, so
 ''' SourceGroup must be set before anything else is called. The typed item and CentrePosition
-''' accessors only return values once MakeFromTemplate has connected them.
+''' accessors only return values once MakeFromTemplate or a built SourceGroup has connected them.
 ''' </summary>
 Public Class DetunningBaffle
 	Implements _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -38,7 +38,8 @@ Public Class DetunningBaffle
 		End Get
 	End Property
     ''' <summary>
-    ''' Before MakeFromTemplate, m_var_thickness is Nothing, so reading or writing this throws.
+    ''' Until MakeFromTemplate runs or a built group is assigned, m_var_thickness is Nothing, so
+    ''' reading or writing this throws.
     ''' eSource picks which value of the item is used and defaults to dsStdOrder.
     ''' </summary>
     Public Property thicknessValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double
@@ -88,10 +89,12 @@ Public Class DetunningBaffle
         Set(ByVal Value As _IDataGroup)
             m_objSrcGroup = Value
             ' The same object is held under three interfaces so each forwarded call can use the
-            ' one it needs. Setting a new source does not reconnect the item refs; they keep
-            ' pointing into the previous group until MakeFromTemplate runs again.
+            ' one it needs. A built source (Template set) reconnects the item refs here; with an
+            ' unbuilt group or Nothing they keep pointing into the previous group until
+            ' MakeFromTemplate runs again.
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
     Public Property RootGroup() As _IDataGroup Implements _IDataObject.RootGroup

@@ -49,7 +49,7 @@ Public Class Exchanger
     'PUBLIC        FROM       _Exchanger              Shell
     Public ReadOnly Property HXShell() As _HXShell Implements _Exchanger.HXShell
         Get
-            ' Returns Nothing until MakeFromTemplate has connected the sub-groups.
+            ' Returns Nothing until MakeFromTemplate runs or a built group is assigned.
             Return m_grp_Shell
         End Get
     End Property
@@ -78,8 +78,8 @@ Public Class Exchanger
     'PUBLIC         FROM       _IDGSpecialisation      SourceGroup
     Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Set(ByVal Value As _IDataGroup)
-            ' Setting the group does not fill the four typed sub-group references; only
-            ' MakeFromTemplate does that.
+            ' A built group (Template set) fills the four typed sub-group references here; for
+            ' an unbuilt group only MakeFromTemplate does, and Nothing leaves them as they were.
             m_objSrcGroup = CType(Value, _IDataGroup)
 
             ' These CType casts throw InvalidCastException unless the group also implements
@@ -87,6 +87,7 @@ Public Class Exchanger
             ' every forwarding member then throws NullReferenceException.
             m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
         Get
             Return m_objSrcGroup
@@ -262,8 +263,8 @@ Public Class Exchanger
     Public Sub MakeFromTemplate(ByVal intTempl As _ITemplatePackage, ByVal sGroupName As String, ByVal sID As String, ByVal bTopLevel As Boolean) Implements _IDataGroup.MakeFromTemplate
         m_objSrcGroup.MakeFromTemplate(intTempl, sGroupName, sID, bTopLevel)
         ' This must follow the template build, so the Shell, TubeBundle, FrontHead and
-        ' RearHead sub-groups read here already exist. Before this call the four typed
-        ' properties return Nothing.
+        ' RearHead sub-groups read here already exist. Unless a built group was assigned, the
+        ' four typed properties return Nothing before this call.
         sb_ConnectSpecialRefs()
     End Sub
 

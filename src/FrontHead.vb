@@ -68,8 +68,8 @@ Public Class FrontHead
 
 
     ''' <summary>
-    ''' This stays Nothing until MakeFromTemplate has run, because only sb_ConnectSpecialRefs
-    ''' assigns it. Setting SourceGroup alone does not.
+    ''' This stays Nothing until MakeFromTemplate has run or a built group is assigned to
+    ''' SourceGroup, because only sb_ConnectSpecialRefs assigns it.
     ''' </summary>
     Public ReadOnly Property FrontHeadType As _IDataItem Implements _FrontHead.FrontHeadType
         Get
@@ -101,6 +101,7 @@ Public Class FrontHead
             m_objSrcGroup = value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -120,7 +120,8 @@ Public Class HXShell
     End Property
 
     ''' <summary>
-    ''' Setting this does not refresh the cached item references; only MakeFromTemplate does that.
+    ''' Setting a built group (Template set) refreshes the cached item references; for an unbuilt
+    ''' group only MakeFromTemplate does that.
     ''' </summary>
     Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
@@ -133,6 +134,7 @@ Public Class HXShell
             m_objSrcGroup = value
             m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

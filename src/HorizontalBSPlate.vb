@@ -29,8 +29,8 @@ Public Class HorizontalBSPlate
 
 #Region "Public Data Items"
     ''' <summary>
-    ''' The seven typed item references stay Nothing until MakeFromTemplate runs. Until then, any
-    ''' ...Value property dereferences Nothing.
+    ''' The seven typed item references stay Nothing until MakeFromTemplate runs or a built group is
+    ''' assigned. Until then, any ...Value property dereferences Nothing.
     ''' </summary>
     Dim m_var_top As IDataItem
     Public ReadOnly Property top() As _IDataItem
@@ -160,8 +160,8 @@ Public Class HorizontalBSPlate
 
 #Region "_IDataGroup implementation"
     ''' <summary>
-    ''' Replacing the source group does not refresh the typed item references. They keep pointing at
-    ''' the previous group's items until MakeFromTemplate runs again.
+    ''' A built group (Template set) refreshes the typed item references. With an unbuilt group or
+    ''' Nothing they keep pointing at the previous group's items until MakeFromTemplate runs again.
     ''' </summary>
     Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
@@ -174,6 +174,7 @@ Public Class HorizontalBSPlate
             ' both interfaces.
             m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

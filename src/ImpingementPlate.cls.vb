@@ -28,8 +28,8 @@ Public Class ImpingementPlate
 	Private m_intSrcGroupObj As _IDataObject
 
     ''' <summary>
-    ''' The cached fields stay Nothing until MakeFromTemplate calls sb_ConnectSpecialRefs. Setting
-    ''' only SourceGroup leaves them unset, and the ...Value properties then fail.
+    ''' The cached fields stay Nothing until sb_ConnectSpecialRefs runs (from MakeFromTemplate or on
+    ''' assigning a built SourceGroup). Until then the ...Value properties fail.
     ''' </summary>
     Private m_var_PlateType As IDataItem
     '~~> ImpingementPlateType
@@ -121,6 +121,7 @@ Public Class ImpingementPlate
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
     Public Property RootGroup() As _IDataGroup Implements _IDataObject.RootGroup
@@ -282,7 +283,7 @@ Public Class ImpingementPlate
     '--------------------------------------------------------------------------------
     Public Sub LoadXML(ByRef intElement as system.Xml.XmlElement) _
                             Implements _IDataObject.LoadXML
-        ' The cached item fields are not rebound here and stay as bound in MakeFromTemplate.
+        ' The cached item fields are not rebound here and stay as last bound.
         m_intSrcGroupObj.LoadXML(intElement)
 
     End Sub

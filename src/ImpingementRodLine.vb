@@ -23,8 +23,8 @@ Public Class ImpingementRodLine
 
     Private m_grpset_CentrePosition As CentrePositions
     ''' <summary>
-    ''' This is Nothing until MakeFromTemplate has run sb_ConnectSpecialRefs; setting SourceGroup
-    ''' alone does not connect it.
+    ''' This is Nothing until MakeFromTemplate, or assigning a built SourceGroup, has run
+    ''' sb_ConnectSpecialRefs; assigning an unbuilt group does not connect it.
     ''' </summary>
     Public ReadOnly Property CentrePosition() As _CentrePositions Implements _ImpingementRodLine.CentrePosition
         Get
@@ -44,6 +44,7 @@ Public Class ImpingementRodLine
             ' and _IGroupCallbackSource.
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
     Public ReadOnly Property Items() As IDataItems Implements _IDataGroup.Items

@@ -4,7 +4,7 @@ Imports ATVInterfaces.AtvDBDataCollections
 ''' <summary>
 ''' Typed wrapper over a generic data group. Every interface member forwards to the source group.
 ''' The typed item and CentrePosition accessors return references cached by sb_ConnectSpecialRefs,
-''' so they are Nothing until MakeFromTemplate has run.
+''' so they are Nothing until MakeFromTemplate has run or a built group is assigned.
 ''' </summary>
 Public Class LongitudinalBaffle
     Implements _LongitudinalBaffle, _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -36,8 +36,8 @@ Public Class LongitudinalBaffle
         End Get
     End Property
     ''' <summary>
-    ''' The Get and Set both go through the cached item, so this needs MakeFromTemplate to have
-    ''' connected it first.
+    ''' The Get and Set both go through the cached item, so this needs MakeFromTemplate or a built
+    ''' SourceGroup to have connected it first.
     ''' </summary>
     Public Property thicknessValue(Optional ByVal eSource As _IDataItem.eDataSource = _IDataItem.eDataSource.dsStdOrder) As Double
         Get
@@ -92,13 +92,14 @@ Public Class LongitudinalBaffle
             Return m_objSrcGroup
         End Get
         Set(ByVal Value As _IDataGroup)
-            ' Replacing the source group does not refresh the cached item and CentrePosition
-            ' references. Only MakeFromTemplate reconnects them.
+            ' A built group (Template set) refreshes the cached item and CentrePosition references
+            ' here. For an unbuilt group only MakeFromTemplate reconnects them.
             m_objSrcGroup = Value
             ' The source group must also implement _IDataObject and _IGroupCallbackSource for
             ' these two assignments to succeed.
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

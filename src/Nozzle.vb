@@ -52,8 +52,8 @@ Public Class Nozzle '--AutoSpDGS(append to class header)
     Public Property internalDiameterValue(
                 Optional ByVal eSource As DOIntfs._IDataItem.eDataSource = DOIntfs._IDataItem.eDataSource.dsStdOrder) As Double
         Get
-            ' Reads through the data item cached at template time, so this fails if used
-            ' before MakeFromTemplate. eSource defaults to dsStdOrder.
+            ' Reads through the cached data item, so this fails if used before MakeFromTemplate
+            ' or a built SourceGroup has connected it. eSource defaults to dsStdOrder.
             internalDiameterValue = CDbl(m_var_internalDiameter.Value(eSource))
         End Get
         Set(ByVal Value As Double)
@@ -108,6 +108,7 @@ Public Class Nozzle '--AutoSpDGS(append to class header)
             ' rather than through m_objSrcGroup.
             m_intSrcGroupObj = CType(m_objSrcGroup, DOIntfs._IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, GCBIntfs._IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 
@@ -209,9 +210,9 @@ Public Class Nozzle '--AutoSpDGS(append to class header)
     End Property
 
     ''' <summary>
-    ''' Runs only from MakeFromTemplate, so the typed fields and the three sub-group properties
-    ''' stay Nothing until the template has been applied. The names looked up here must match
-    ''' the item and group keys that NozzleTempl registers.
+    ''' Runs from MakeFromTemplate and when a built group is assigned to SourceGroup, so the typed
+    ''' fields and the three sub-group properties stay Nothing until then. The names looked up here
+    ''' must match the item and group keys that NozzleTempl registers.
     ''' </summary>
     Private Sub sb_ConnectSpecialRefs()
         '--Connect item refs

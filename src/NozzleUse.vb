@@ -30,8 +30,8 @@ Public Class NozzleUse
     Private m_intSrcGroupCBS As _IGroupCallbackSource
 
     ''' <summary>
-    ''' Nothing until sb_ConnectSpecialRefs runs from MakeFromTemplate. Using the typed accessors
-    ''' before that throws NullReferenceException.
+    ''' Nothing until sb_ConnectSpecialRefs runs, from MakeFromTemplate or on assigning a built
+    ''' group. Using the typed accessors before that throws NullReferenceException.
     ''' </summary>
     Private m_var_useType As IDataItem
     Private m_var_location As IDataItem
@@ -75,6 +75,7 @@ Public Class NozzleUse
             ' _IGroupCallbackSource. Assigning Nothing leaves all three fields Nothing.
             m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -37,8 +37,8 @@ Public Class PassRegion
     Private m_var_yMax As IDataItem
 
     ''' <summary>
-    ''' This and the item fields above stay Nothing until MakeFromTemplate has run. Until then, the
-    ''' typed properties return Nothing and the Value properties fail.
+    ''' This and the item fields above stay Nothing until MakeFromTemplate has run or a built group
+    ''' is assigned. Until then, the typed properties return Nothing and the Value properties fail.
     ''' </summary>
     Private m_grpset_TubeLine As TubeLines
 
@@ -160,11 +160,12 @@ Public Class PassRegion
             Return m_objSrcGroup
         End Get
         Set(ByVal Value As _IDataGroup)
-            ' Replacing the source does not reconnect the special references. They keep pointing
-            ' at the previous group's items until MakeFromTemplate is called again.
+            ' A built source (Template set) reconnects the special references here. Otherwise they
+            ' keep pointing at the previous group's items until MakeFromTemplate is called again.
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 
@@ -276,8 +277,8 @@ Public Class PassRegion
     End Property
 
     ''' <summary>
-    ''' The names here must match the keys used in PassRegionTempl. This is only called from
-    ''' MakeFromTemplate.
+    ''' The names here must match the keys used in PassRegionTempl. This is called from
+    ''' MakeFromTemplate and, for a built group, from the SourceGroup setter.
     ''' </summary>
     Private Sub sb_ConnectSpecialRefs()
 

@@ -60,6 +60,7 @@ Public Class RearHead
         m_objSrcGroup = intSrc
         m_intSrcGroupObj = m_objSrcGroup
         m_intSrcGroupCBS = m_objSrcGroup
+        If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
       End Set
     End Property
     Public Property RootGroup() As _IDataGroup Implements _IDataObject.RootGroup

@@ -3,8 +3,8 @@ Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Typed wrapper over a generic data group built from the RectangularSection template. The
-''' typed item fields and CentrePosition are filled only by MakeFromTemplate, so they stay
-''' Nothing until it has run.
+''' typed item fields and CentrePosition are filled by MakeFromTemplate or by assigning a built
+''' group to SourceGroup, so they stay Nothing until then.
 ''' </summary>
 Public Class RectangularSection
     Implements _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -93,9 +93,10 @@ Public Class RectangularSection
             ' The same object is also held under its _IDataObject and _IGroupCallbackSource
             ' interfaces, so it must implement both.
             m_intSrcGroupObj = m_objSrcGroup
-            ' Setting SourceGroup does not refresh the typed item fields. They still point at
-            ' the previous group's items until MakeFromTemplate runs again.
+            ' Only a built group (Template set) refreshes the typed item fields here. Otherwise
+            ' they still point at the previous group's items until MakeFromTemplate runs again.
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -123,14 +123,15 @@ Public Class Region
         End Get
         Set(ByVal Value As _IDataGroup)
             ' Because the field is declared WithEvents, assigning it also moves the forwarded
-            ' event handlers below onto the new group. The cached coordinate items are not
-            ' refreshed here; only MakeFromTemplate sets them.
+            ' event handlers below onto the new group. The cached coordinate items are refreshed
+            ' here only for a built group; otherwise MakeFromTemplate sets them.
             m_objSrcGroup = Value
             ' Both casts throw InvalidCastException unless the group also implements _IDataObject
             ' and _IGroupCallbackSource. The members that use these two fields depend on them
             ' being set here.
             m_intSrcGroupObj = DirectCast(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = DirectCast(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

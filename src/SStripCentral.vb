@@ -27,8 +27,8 @@ Public Class SStripCentral
     Private m_var_degreesFromVertical As IDataItem
 
     ''' <summary>
-    ''' Filled only by sb_ConnectSpecialRefs. Until MakeFromTemplate runs, this and the four item
-    ''' fields are Nothing.
+    ''' Filled only by sb_ConnectSpecialRefs. Until MakeFromTemplate runs or a built group is
+    ''' assigned, this and the four item fields are Nothing.
     ''' </summary>
     Private m_grp_CentrePosition As CentrePosition
 #End Region
@@ -103,8 +103,8 @@ Public Class SStripCentral
     End Property
 
     ''' <summary>
-    ''' Setting the source does not refresh the cached item and subgroup references. Only
-    ''' MakeFromTemplate does that.
+    ''' Setting a built source (Template set) refreshes the cached item and subgroup references.
+    ''' For an unbuilt group only MakeFromTemplate does that.
     ''' </summary>
     Public Property SourceGroup As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
@@ -116,6 +116,7 @@ Public Class SStripCentral
             ' Nothing source leaves all three fields Nothing.
             m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -13,8 +13,8 @@ Public Class SealingRodLine
     '
     Public ReadOnly Property diameter() As _IDataItem
         Get
-            ' This is Nothing until MakeFromTemplate has run. Setting SourceGroup alone does not
-            ' connect it.
+            ' This is Nothing until MakeFromTemplate has run or a built group is assigned.
+            ' Setting an unbuilt SourceGroup does not connect it.
             Return (Me.m_var_diameter)
         End Get
     End Property
@@ -32,7 +32,8 @@ Public Class SealingRodLine
     '
     Public ReadOnly Property CentrePosition() As _CentrePositions
         Get
-            ' This is Nothing until MakeFromTemplate has connected the CentrePosition set.
+            ' This is Nothing until MakeFromTemplate or a built SourceGroup has connected the
+            ' CentrePosition set.
             Return Me.m_grpset_CentrePosition
         End Get
     End Property
@@ -47,6 +48,7 @@ Public Class SealingRodLine
             Me.m_objSrcGroup = Value
             Me.m_intSrcGroupObj = CType(Me.m_objSrcGroup, _IDataObject)
             Me.m_intSrcGroupCBS = CType(Me.m_objSrcGroup, _IGroupCallbackSource)
+            If Not Me.m_objSrcGroup Is Nothing AndAlso Not Me.m_objSrcGroup.Template Is Nothing Then Me.sb_ConnectSpecialRefs()
         End Set
     End Property
     '

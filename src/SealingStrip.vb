@@ -21,8 +21,8 @@ Public Class SealingStrip
     Private m_intSrcGroupCBS As _IGroupCallbackSource
 
     ''' <summary>
-    ''' These typed references stay Nothing until MakeFromTemplate runs; setting SourceGroup alone
-    ''' does not fill them.
+    ''' These typed references stay Nothing until MakeFromTemplate runs or a built group is
+    ''' assigned; setting an unbuilt SourceGroup does not fill them.
     ''' </summary>
     Private m_var_setNumber As IDataItem
     Private m_var_thickness As IDataItem
@@ -116,6 +116,7 @@ Public Class SealingStrip
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
 
         End Set
     End Property

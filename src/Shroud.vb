@@ -124,11 +124,12 @@ Public Class Shroud
         Set
             ' With Option Strict Off the two assignments below are runtime casts. They throw
             ' InvalidCastException if the group does not implement _IDataObject or
-            ' _IGroupCallbackSource. The item fields are not reconnected here and still refer to
-            ' the previous group's items.
+            ' _IGroupCallbackSource. The item fields are reconnected here only for a built group;
+            ' otherwise they still refer to the previous group's items.
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Typed wrapper around a generic data group. Every data-group, serialisation and callback call is
-''' forwarded to that group; only the strip fields are cached here, after MakeFromTemplate.
+''' forwarded to that group; only the strip fields are cached here, after MakeFromTemplate or when a
+''' built group is assigned.
 ''' </summary>
 Public Class SStripPeripheral
     Implements _SStripPeripheral, _IDGSpecialisation, _IGroupCallbackSource, _IDataObject, _IDataGroup
@@ -129,6 +130,7 @@ Public Class SStripPeripheral
             'Set references
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

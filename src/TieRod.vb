@@ -27,8 +27,8 @@ Public Class TieRod
     Private m_intSrcGroupCBS As DataObjects._IGroupCallbackSource
 
     ''' <summary>
-    ''' This stays Nothing until MakeFromTemplate runs. diameterValue called before then throws
-    ''' NullReferenceException.
+    ''' This stays Nothing until MakeFromTemplate runs or a built group is assigned. diameterValue
+    ''' called before then throws NullReferenceException.
     ''' </summary>
     Private m_var_diameter As DataObjects.IDataItem
     Public ReadOnly Property diameter() As DataObjects._IDataItem Implements DataObjects._TieRod.diameter
@@ -60,13 +60,14 @@ Public Class TieRod
         Set(ByVal intGrp As DataObjects._IDataGroup)
 
             ' Assigning a WithEvents field unhooks the handlers from the old group and hooks them
-            ' to the new one. The cached diameter and CentrePosition are not refreshed here; only
-            ' MakeFromTemplate sets them.
+            ' to the new one. The cached diameter and CentrePosition are refreshed here only for a
+            ' built group; otherwise MakeFromTemplate sets them.
             m_objSrcGroup = intGrp
 
             '// Set up the IDataObject interfaces
             m_intSrcGroupObj = CType(m_objSrcGroup, DataObjects._IDataObject)
             m_intSrcGroupCBS = CType(m_objSrcGroup, DataObjects._IGroupCallbackSource)
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
 
         End Set
     End Property

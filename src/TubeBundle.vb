@@ -451,6 +451,7 @@ Public Class TubeBundle
             ' implement _IDataObject or _IGroupCallbackSource.
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 
@@ -566,8 +567,8 @@ Public Class TubeBundle
     End Property
 
     ''' <summary>
-    ''' Refreshes the cached typed references from the source group. It is private and called only
-    ''' from MakeFromTemplate, so setting SourceGroup alone leaves the old references in place.
+    ''' Refreshes the cached typed references from the source group. It is private and called from
+    ''' MakeFromTemplate and, for a built group, from the SourceGroup setter.
     ''' </summary>
     Private Sub sb_ConnectSpecialRefs()
         ' Item names must match the names the template gives the items exactly, including case

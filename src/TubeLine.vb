@@ -28,7 +28,8 @@ Public Class TubeLine
   
   ''' <summary>
   ''' These five fields are set only in sb_ConnectSpecialRefs. They stay Nothing until
-  ''' MakeFromTemplate has run, so the typed properties must not be used before then.
+  ''' MakeFromTemplate has run or a built group is assigned, so the typed properties must not be
+  ''' used before then.
   ''' </summary>
   Private m_var_tubeLineIdentifier As IDataItem
   Private m_var_tubeType As IDataItem
@@ -105,8 +106,8 @@ Public Class TubeLine
   
   ''' <summary>
   ''' Set this before any other member is used, since they all dereference these fields. CType
-  ''' throws at once if the source lacks _IDataObject or _IGroupCallbackSource. Setting it does not
-  ''' refresh the cached items; only MakeFromTemplate does.
+  ''' throws at once if the source lacks _IDataObject or _IGroupCallbackSource. Setting a built
+  ''' group refreshes the cached items; for an unbuilt group only MakeFromTemplate does.
   ''' </summary>
   Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
     Get
@@ -118,6 +119,7 @@ Public Class TubeLine
       
       m_intSrcGroupObj = CType(m_objSrcGroup, _IDataObject)
       m_intSrcGroupCBS = CType(m_objSrcGroup, _IGroupCallbackSource)
+      If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
     
     End Set
   End Property
@@ -306,7 +308,7 @@ Public Class TubeLine
   End Sub
   
   ''' <summary>
-  ''' This does not call sb_ConnectSpecialRefs. The cached references stay as MakeFromTemplate set
+  ''' This does not call sb_ConnectSpecialRefs. The cached references stay as it last set
   ''' them.
   ''' </summary>
   Public Sub LoadXML(ByRef intElement As XmlElement) Implements _IDataObject.LoadXML

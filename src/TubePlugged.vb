@@ -21,7 +21,8 @@ Public Class TubePlugged
 	Private m_intSrcGroupObj As _IDataObject
 	Private m_intSrcGroupCBS As _IGroupCallbackSource
 	''' <summary>
-	''' These cached references stay Nothing until MakeFromTemplate calls sb_ConnectSpecialRefs.
+	''' These cached references stay Nothing until MakeFromTemplate, or assigning a built SourceGroup,
+	''' calls sb_ConnectSpecialRefs.
 	''' Until then the typed properties throw NullReferenceException.
 	''' </summary>
 	Private m_var_TubeLineIndex As IDataItem
@@ -78,6 +79,7 @@ Public Class TubePlugged
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
     Public Property ID() As String Implements _IDataObject.ID

@@ -9,9 +9,9 @@ Public Class TubeRegion
 #Region "Special Interface type objects"
 
     ''' <summary>
-    ''' These five fields are filled only by sb_ConnectSpecialRefs, and only MakeFromTemplate calls
-    ''' it. Until then they are Nothing, and the item properties and the ...Value properties cannot
-    ''' be used.
+    ''' These five fields are filled only by sb_ConnectSpecialRefs, run by MakeFromTemplate or on
+    ''' assigning a built group. Until then they are Nothing, and the item properties and the
+    ''' ...Value properties cannot be used.
     ''' </summary>
     Private m_var_OTL As IDataItem
     Private m_var_xMin As IDataItem
@@ -124,11 +124,12 @@ Public Class TubeRegion
         Set(ByVal value As _IDataGroup)
             ' The same object is held under three interface types. It must also implement
             ' _IDataObject and _IGroupCallbackSource, because ID, XML and handler calls go through
-            ' those fields. Assigning a new group does not rebind the item fields; they keep
-            ' pointing at the previous group's items until MakeFromTemplate runs again.
+            ' those fields. Only a built group (Template set) rebinds the item fields here; else
+            ' they keep pointing at the previous group's items until MakeFromTemplate runs again.
             m_objSrcGroup = value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

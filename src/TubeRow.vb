@@ -24,7 +24,8 @@ Public Class TubeRow
     Private m_intSrcGroupObj As _IDataObject
     Private m_intSrcGroupCBS As _IGroupCallbackSource
     ''' <summary>
-    ''' This is filled only by MakeFromTemplate. Until then, TubeLine returns Nothing.
+    ''' This is filled by MakeFromTemplate or by assigning a built group. Until then, TubeLine
+    ''' returns Nothing.
     ''' </summary>
     Private m_grpset_TubeLine As TubeLines
 
@@ -40,11 +41,12 @@ Public Class TubeRow
         Set(ByVal value As _IDataGroup)
             ' The source group is stored first so the two interface views below are taken from the
             ' same object. The source must also implement _IDataObject and _IGroupCallbackSource,
-            ' or these implicit conversions fail. Setting the source does not refresh the cached
-            ' TubeLine set.
+            ' or these implicit conversions fail. Only a built source (Template set) refreshes the
+            ' cached TubeLine set here.
             m_objSrcGroup = value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 

@@ -17,8 +17,8 @@ Public Class UTube
     Private m_intSrcGroupCBS As _IGroupCallbackSource
 
     ''' <summary>
-    ''' Set only by sb_ConnectSpecialRefs, so TubeLine stays Nothing until MakeFromTemplate has run.
-    ''' Assigning SourceGroup alone does not refresh it.
+    ''' Set only by sb_ConnectSpecialRefs, so TubeLine stays Nothing until MakeFromTemplate has run
+    ''' or a built group is assigned. Assigning an unbuilt SourceGroup does not refresh it.
     ''' </summary>
     Private m_grpset_TubeLine As TubeLines
 
@@ -39,6 +39,7 @@ Public Class UTube
             Me.m_objSrcGroup = Value
             Me.m_intSrcGroupObj = Me.m_objSrcGroup
             Me.m_intSrcGroupCBS = Me.m_objSrcGroup
+            If Not Me.m_objSrcGroup Is Nothing AndAlso Not Me.m_objSrcGroup.Template Is Nothing Then Me.sb_ConnectSpecialRefs()
         End Set
     End Property
 #Region "_IDataGroup"

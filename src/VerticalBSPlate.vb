@@ -34,8 +34,8 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
     '-----------------------------
     Private m_var_left As IDataItem
     ''' <summary>
-    ''' These stay Nothing until MakeFromTemplate runs sb_ConnectSpecialRefs. Before then, leftValue
-    ''' and rightValue throw NullReferenceException.
+    ''' These stay Nothing until MakeFromTemplate, or assigning a built SourceGroup, runs
+    ''' sb_ConnectSpecialRefs. Before then, leftValue and rightValue throw NullReferenceException.
     ''' </summary>
     Private m_var_right As IDataItem
 
@@ -77,8 +77,8 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
 
     ''' <summary>
     ''' Assigning the WithEvents field detaches the handlers below from the old group and attaches
-    ''' them to the new one. The setter does not refresh m_var_left or m_var_right, so they keep
-    ''' pointing at the previous group's items until MakeFromTemplate runs.
+    ''' them to the new one. The setter refreshes m_var_left and m_var_right only for a built group;
+    ''' otherwise they keep pointing at the previous group's items until MakeFromTemplate runs.
     ''' </summary>
     Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
@@ -90,6 +90,7 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
             m_objSrcGroup = Value
             m_intSrcGroupObj = m_objSrcGroup
             m_intSrcGroupCBS = m_objSrcGroup
+            If Not m_objSrcGroup Is Nothing AndAlso Not m_objSrcGroup.Template Is Nothing Then sb_ConnectSpecialRefs()
         End Set
     End Property
 
@@ -248,8 +249,8 @@ Public Class VerticalBSPlate : Implements _IDGSpecialisation
 #Region " _IDataObject implementation "
 
     ''' <summary>
-    ''' LoadXML does not re-run sb_ConnectSpecialRefs, so left and right keep the items fetched by
-    ''' MakeFromTemplate.
+    ''' LoadXML does not re-run sb_ConnectSpecialRefs, so left and right keep the items it last
+    ''' fetched.
     ''' </summary>
     Public Sub LoadXML(ByRef intElement As System.Xml.XmlElement) Implements _IDataObject.LoadXML
         m_intSrcGroupObj.LoadXML(intElement)

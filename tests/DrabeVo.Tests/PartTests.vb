@@ -111,4 +111,33 @@ Public Class PartTests
         Assert.Same(baffle, ds.FindObject("\HX1\TubeBundle\1\LongitudinalBaffle[]\7"))
     End Sub
 
+    <Fact>
+    Public Sub WrapperOverABuiltGroupReachesItsItems()
+        Dim ds As New DataSet
+        Dim first As Region = ds.CreateDataGroup("Region", "R1", "Exchanger")
+        Dim second As Region = ds.CreateDataGroup("Region", "R2", "Exchanger")
+        first.xMinValue(eUser) = 0.1
+        Dim region As New Region
+        region.SourceGroup = first.SourceGroup
+        Assert.Equal(0.1, region.xMinValue, 6)
+        region.SourceGroup = second.SourceGroup
+        region.xMinValue(eEngine) = 0.3
+        Assert.Equal(0.3, second.xMinValue, 6)
+        Assert.Equal(0.1, first.xMinValue, 6)
+
+        Dim strip As SealingStrip = ds.CreateDataGroup("SealingStrip", "S1", "Exchanger")
+        strip.CentrePosition.yValue(eUser) = 0.4
+        Dim strip2 As New SealingStrip
+        strip2.SourceGroup = strip.SourceGroup
+        Assert.Equal(0.4, strip2.CentrePosition.yValue, 6)
+
+        ' A centre position read from an XML element
+        Dim doc As New Xml.XmlDocument
+        doc.LoadXml("<CentrePosition><x value=""1.5""/></CentrePosition>")
+        Dim pos As New CentrePosition
+        pos.SourceGroup = CType(ds.CreateDataGroup("CentrePosition", "C1", "Exchanger"), CentrePosition).SourceGroup
+        pos.LoadXML(doc.DocumentElement)
+        Assert.Equal(1.5, pos.xValue, 6)
+    End Sub
+
 End Class
