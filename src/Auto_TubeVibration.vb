@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Typed view over a generic data group. Every untyped member delegates to the source group, so

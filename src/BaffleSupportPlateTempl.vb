@@ -1,4 +1,3 @@
-Imports DORLAZATemplate1.DORLAZAExchanger
 
 ''' <summary>
 ''' Template for the BaffleSupportPlate group. The five item keys added here are the names

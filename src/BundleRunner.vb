@@ -1,4 +1,3 @@
-Imports ExchangerPackage
 
 ''' <summary>
 ''' Typed view over a generic data group. Every member forwards to the source group, so SourceGroup

@@ -1,4 +1,3 @@
-Imports ExchangerPackage
 
 ''' <summary>
 ''' Typed collection over a generic group set. SourceGroupSet must be set before any other member is

@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Wraps a source data group and passes all work on to it, so every member except SourceGroup needs

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports DORLAZAInterfacesVB.DORLAZATypes
 
 ''' <summary>
 ''' Wraps an inner ITemplatePackage: it registers the part templates, and its factory methods swap

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports DORLAZAInterfacesVB.DORLAZATypes
 Imports DrabeVo.ExchangerPackage
 
 ''' <summary>

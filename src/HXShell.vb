@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Typed view over a generic data group. All structure, XML and callback calls go to the source

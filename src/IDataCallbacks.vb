@@ -1,6 +1,3 @@
-Imports DORLAZAInterfacesVB
-Imports DORLAZAInterfacesVB._IDataCallbackSource
-Imports DORLAZAInterfacesVB._IDataItem
 
 ''' <summary>
 ''' A caller's item handler inherits this class and overrides the notifications it wants; the

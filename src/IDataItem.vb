@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports DORLAZAInterfacesVB
 ''' <summary>
 ''' A single data item that keeps one value per eDataSource slot. Every set fires the callback
 ''' helper and then the Changed event, and the item reads and writes its own elements in XML.

@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports ATVInterfaces.AtvDBDataCollections
 
 ''' <summary>
 ''' Typed wrapper over a generic data group. Every interface member forwards to the source group.

@@ -1,4 +1,3 @@
-Imports ATVInterfaces.AtvDBDataCollections
 ''' <summary>
 ''' Template for the LongitudinalBaffle group. It defines the three Single items and the one
 ''' CentrePosition sub-group that LongitudinalBaffle looks up by these exact names.

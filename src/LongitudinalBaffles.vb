@@ -1,4 +1,3 @@
-Imports ATVInterfaces.AtvDBDataCollections
 ''' <summary>
 ''' Typed collection wrapper. SourceGroupSet must be assigned before any other member is used, since
 ''' each one forwards to m_objSrcSet.

@@ -1,9 +1,3 @@
-Imports DORLAZAInterfacesVB
-Imports DORLAZAInterfacesVB.DGSIntfs
-Imports DORLAZAInterfacesVB.GDSIntfs
-Imports DORLAZAInterfacesVB.GCBIntfs
-Imports DORLAZAInterfacesVB.DOIntfs
-Imports DORLAZAInterfacesVB.tpltyp
 
 Imports System.Xml
 

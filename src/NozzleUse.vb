@@ -1,5 +1,4 @@
 Option Strict On
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Wraps a source data group for nozzle-use data. Every member passes to that group, and useType

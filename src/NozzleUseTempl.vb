@@ -1,5 +1,4 @@
 Option Strict On
-Imports DORLAZAInterfacesVB
 
 Public Class NozzleUseTempl
   Implements _IDataGroupTemplate

@@ -1,6 +1,4 @@
 Imports System.Xml
-Imports DrabeVoInterfaces.ATVUtilitiesVB
-Imports DrabeVoInterfaces.DrabeVoVB
 
 ''' <summary>
 ''' Typed wrapper over a generic _IDataGroup. It holds no data of its own, and every member reads or

@@ -1,5 +1,3 @@
-Imports DrabeVoInterfaces.ATVUtilitiesVB
-Imports DrabeVoInterfaces.DrabeVoVB
 
 ''' <summary>
 ''' Template for the PassRegion data group: one TubeLine sub-group reference and six items. Every

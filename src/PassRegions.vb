@@ -1,5 +1,3 @@
-Imports DrabeVoInterfaces.ATVUtilitiesVB
-Imports DrabeVoInterfaces.DrabeVoVB
 
 ''' <summary>
 ''' Typed collection of pass regions over a generic IDataGroups set. SourceGroupSet must be assigned

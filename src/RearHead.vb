@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 Imports System.Xml
 
 ''' <summary>

@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Template for the "RearHead" group. It defines one enumeration item and forwards everything else

@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Typed wrapper over a generic data group built from the RectangularSection template. The

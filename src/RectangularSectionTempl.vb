@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Template for the RectangularSection group: three single-precision items and exactly one

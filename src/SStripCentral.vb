@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 
 Imports System.Xml
-Imports DORLAZATools
 
 ''' <summary>
 ''' Typed view over a generic data group. Every member forwards to the source group, so this class

@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports DORLAZATools
 
 ''' <summary>
 ''' Field template for SStripCentral groups. The group name, subgroup reference and item keys

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports ExchangerPackage
 
 ''' <summary>
 ''' Template for the "Shroud" group: one CentrePosition group ref and three items. The item keys

@@ -1,6 +1,5 @@
 Option Explicit
 
-Imports DORLAZAInterfacesVB
 Imports System.Xml
 ''' <summary>
 ''' Typed wrapper over a generic data group. Almost every member forwards to m_objSrcGroup. Only the

@@ -1,4 +1,3 @@
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Template for the "TieRod" group: one CentrePosition sub-group and a single "diameter" item.

@@ -1,6 +1,5 @@
 Option Explicit
 
-Imports DORLAZAInterfacesVB
 
 ''' <summary>
 ''' Typed collection of TieRod groups that forwards to m_objSrcSet. SourceGroupSet must be assigned

@@ -1,5 +1,3 @@
-Imports ExchangerPackage.DataItemDef
-Imports ExchangerPackage.ExchangerImplConsts
 
 ''' <summary>
 ''' Typed wrapper over one tube-bundle data group. All state lives in the source group; this class

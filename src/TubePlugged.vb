@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ATVInterfacesVB
 
 ''' <summary>
 ''' Typed wrapper for one plugged-tube record. It holds the generic group under three interfaces and

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ATVInterfacesVB
 
 ''' <summary>
 ''' Template for "TubePlugged" records. The constructor builds the whole definition.

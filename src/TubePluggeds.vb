@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ATVInterfacesVB
 
 ''' <summary>
 ''' Typed view of a set of plugged-tube groups. Every member forwards to m_objSrcSet, so

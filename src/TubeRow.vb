@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports ATVInterfacesVB
 
 ''' <summary>
 ''' Wraps a generic record group as a tube row. Data, XML and callbacks go to that source group, and

@@ -1,4 +1,3 @@
-Imports ATVInterfacesVB
 
 ''' <summary>
 ''' Template for a TubeRow group. It always carries a child ref to TubeLine, so every row built from

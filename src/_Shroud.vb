@@ -1,4 +1,3 @@
-Imports ExchangerPackage
 
 Public Interface _Shroud
     ReadOnly Property internalDiameter() As _IDataItem

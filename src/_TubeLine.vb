@@ -1,4 +1,3 @@
-Imports ExchangerPackage
 
 Public Interface _TubeLine
     ''' <summary>
