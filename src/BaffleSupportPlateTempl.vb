@@ -18,22 +18,22 @@ Public Class BaffleSupportPlateTempl
    Private Sub Class_Initialize_Renamed()
 
       Dim intDef As IDataItemDef
-      Dim intDefs As IEnumerationList
+      Dim intEnumList As IEnumerationList
 
       ' Must exist before any forwarded member is called.
       m_intGrp = New IDataGroupTemplate
       m_intGrp.GroupName = sName
 
       ' Cut
-      intDefs = New IEnumerationList
-      intDefs.Path = "BaffleCut"
+      intEnumList = New IEnumerationList
+      intEnumList.Path = "BaffleCut"
       ' Numbering starts at 1 and each name has its own value; renumbering changes which name an
       ' already-set value maps to.
-      intDefs.Add("bcNone", , 1)
-      intDefs.Add("bcHorizontal", , 2)
-      intDefs.Add("bcVertical", , 3)
-      intDefs.Add("bcVerticalTop", , 4)
-      intDefs.Add("bcVerticalBottom", , 5)
+      intEnumList.Add("bcNone", , 1)
+      intEnumList.Add("bcHorizontal", , 2)
+      intEnumList.Add("bcVertical", , 3)
+      intEnumList.Add("bcVerticalTop", , 4)
+      intEnumList.Add("bcVerticalBottom", , 5)
 
       intDef = New IDataItemDef
       With intDef
@@ -42,7 +42,7 @@ Public Class BaffleSupportPlateTempl
          .DefaultVal = Nothing
          ' The enumerations use a one-space unit string while the three lengths use metres.
          .Units = " "
-         .EnumerationList = intDefs
+         .EnumerationList = intEnumList
       End With
       ' The key is kept equal to ItemName so lookups by either give the same item.
       m_intGrp.AddItem(intDef, "Cut")
@@ -61,16 +61,16 @@ Public Class BaffleSupportPlateTempl
       m_intGrp.AddItem(intDef, "OuterDiameter")
 
       ' Baffle type
-      intDefs = New IEnumerationList
+      intEnumList = New IEnumerationList
       ' Path has the same name as the ExchangerPackage.BaffleType type that BaffleTypeValue
       ' returns.
-      intDefs.Path = "BaffleType"
-      intDefs.Add("btSingleSeg", , 1)
-      intDefs.Add("btDoubleSegInner", , 2)
-      intDefs.Add("btDoubleSegOuter", , 3)
-      intDefs.Add("btTripleSegInner", , 4)
-      intDefs.Add("btTripleSegOuter", , 5)
-      intDefs.Add("btTripleSegMiddle", , 6)
+      intEnumList.Path = "BaffleType"
+      intEnumList.Add("btSingleSeg", , 1)
+      intEnumList.Add("btDoubleSegInner", , 2)
+      intEnumList.Add("btDoubleSegOuter", , 3)
+      intEnumList.Add("btTripleSegInner", , 4)
+      intEnumList.Add("btTripleSegOuter", , 5)
+      intEnumList.Add("btTripleSegMiddle", , 6)
 
       intDef = New IDataItemDef
       With intDef
@@ -78,7 +78,7 @@ Public Class BaffleSupportPlateTempl
          .DataType = IDataItemDef.eDataObjectType.dotEnumeration
          .DefaultVal = Nothing
          .Units = " "
-         .EnumerationList = intDefs
+         .EnumerationList = intEnumList
       End With
       m_intGrp.AddItem(intDef, "BaffleType")
 

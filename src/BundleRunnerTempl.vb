@@ -138,7 +138,7 @@ Public Class BundleRunnerTempl
         End Set
     End Property
 
-    Private Sub IDataGroupTemplate_Free() Implements _IDataGroupTemplate.Free
+    Private Sub Free() Implements _IDataGroupTemplate.Free
         m_intGrp.Free()
     End Sub
 End Class

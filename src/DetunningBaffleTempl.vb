@@ -16,8 +16,8 @@ Public Class DetunningBaffleTempl
 
         'Local Declarations
 
-        Dim varGRef As IGroupRef
-        Dim varItem As IDataItemDef
+        Dim intGrpRef As IGroupRef
+        Dim intItem As IDataItemDef
 
         'Setup the Group Template
         m_intGrp = New IDataGroupTemplate
@@ -26,21 +26,21 @@ Public Class DetunningBaffleTempl
         'Add Elements
         'GroupRefs
 
-        varGRef = New IGroupRef
+        intGrpRef = New IGroupRef
         ' AutoMakeCount 1 with low and high limits of 1 means exactly one CentrePosition is made
         ' and kept. DetunningBaffle.sb_ConnectSpecialRefs takes that single entry.
-        With varGRef
+        With intGrpRef
             .GroupName = "CentrePosition"
             .AutoMakeCount = 1
             .LowCountLimit = 1
             .HighCountLimit = 1
         End With
-        m_intGrp.AddGroupRef(varGRef, "CentrePosition")
+        m_intGrp.AddGroupRef(intGrpRef, "CentrePosition")
 
         'DataItems
 
-        varItem = New IDataItemDef
-        With varItem
+        intItem = New IDataItemDef
+        With intItem
             ' The item name and the key passed to AddItem are the same string. DetunningBaffle
             ' fetches the item by this key.
             .ItemName = "thickness"
@@ -50,27 +50,27 @@ Public Class DetunningBaffleTempl
             .EnumerationList = Nothing
         End With
         ' DefaultVal is Nothing for every item, so no starting value is set by the template.
-        m_intGrp.AddItem(varItem, "thickness")
+        m_intGrp.AddItem(intItem, "thickness")
 
-        varItem = New IDataItemDef
-        With varItem
+        intItem = New IDataItemDef
+        With intItem
             .ItemName = "width"
             .DataType = IDataItemDef.eDataObjectType.dotSingle
             .DefaultVal = Nothing
             .Units = "m"
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem(varItem, "width")
+        m_intGrp.AddItem(intItem, "width")
 
-        varItem = New IDataItemDef
-        With varItem
+        intItem = New IDataItemDef
+        With intItem
             .ItemName = "degreesFromVertical"
             .DataType = IDataItemDef.eDataObjectType.dotSingle
             .DefaultVal = Nothing
             .Units = " "
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem(varItem, "degreesFromVertical")
+        m_intGrp.AddItem(intItem, "degreesFromVertical")
 
     End Sub
 

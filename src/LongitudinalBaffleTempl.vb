@@ -14,7 +14,7 @@ Public Class LongitudinalBaffleTempl
     ''' </summary>
     Private Sub Class_Initialize_Renamed()
         Dim intItem As IDataItemDef
-        Dim intConn As IGroupRef
+        Dim intGrpRef As IGroupRef
 
         m_intGrp = New IDataGroupTemplate
         m_intGrp.GroupName = sName
@@ -22,13 +22,13 @@ Public Class LongitudinalBaffleTempl
 
         ' Auto-make count, low limit and high limit all set to 1 mean exactly one CentrePosition
         ' exists. The wrapper's Item(1) lookup depends on this.
-        intConn = New IGroupRef
-        intConn.GroupName = "CentrePosition"
-        intConn.AutoMakeCount = 1
-        intConn.LowCountLimit = 1
-        intConn.HighCountLimit = 1
+        intGrpRef = New IGroupRef
+        intGrpRef.GroupName = "CentrePosition"
+        intGrpRef.AutoMakeCount = 1
+        intGrpRef.LowCountLimit = 1
+        intGrpRef.HighCountLimit = 1
 
-        m_intGrp.AddGroupRef(intConn, "CentrePosition")
+        m_intGrp.AddGroupRef(intGrpRef, "CentrePosition")
         intItem = New IDataItemDef
 
         With intItem

@@ -17,7 +17,7 @@ Public Class RectangularSectionTempl
         ' template.
         m_intGrp.GroupName = sName
 
-        Dim snewitem As IDataItemDef
+        Dim intItem As IDataItemDef
         'create new item to add to collection...
 
         Dim NewGrpRef As IGroupRef
@@ -32,8 +32,8 @@ Public Class RectangularSectionTempl
         NewGrpRef.HighCountLimit = 1
         m_intGrp.AddGroupRef(NewGrpRef, "CentrePosition")
 
-        snewitem = New IDataItemDef
-        With snewitem
+        intItem = New IDataItemDef
+        With intItem
             ' Each item is added under a key equal to its ItemName. The wrapper class looks
             ' items up by these same names.
             .ItemName = "thickness"
@@ -43,22 +43,22 @@ Public Class RectangularSectionTempl
             .Units = "m"
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem(snewitem, "thickness")
+        m_intGrp.AddItem(intItem, "thickness")
 
 
-        snewitem = New IDataItemDef
-        With snewitem
+        intItem = New IDataItemDef
+        With intItem
             .ItemName = "width"
             .DataType = IDataItemDef.eDataObjectType.dotSingle
             .DefaultVal = Nothing
             .Units = "m"
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem(snewitem, "width")
+        m_intGrp.AddItem(intItem, "width")
 
 
-        snewitem = New IDataItemDef
-        With snewitem
+        intItem = New IDataItemDef
+        With intItem
             .ItemName = "degreesFromVertical"
             .DataType = IDataItemDef.eDataObjectType.dotSingle
             .DefaultVal = Nothing
@@ -66,7 +66,7 @@ Public Class RectangularSectionTempl
             .Units = " "
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem(snewitem, "degreesFromVertical")
+        m_intGrp.AddItem(intItem, "degreesFromVertical")
     End Sub
     Public Sub New()
         MyBase.New()

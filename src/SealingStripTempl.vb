@@ -18,12 +18,12 @@ Public Class SealingStripTempl
 
         ' Limits of 1 and 1 with an auto-make count of 1 give exactly one CentrePosition, which
         ' SealingStrip reads as index 1.
-        Dim var_MyObject1 As IGroupRef = New IGroupRef
-        var_MyObject1.GroupName = "CentrePosition"
-        var_MyObject1.AutoMakeCount = 1
-        var_MyObject1.LowCountLimit = 1
-        var_MyObject1.HighCountLimit = 1
-        m_intGrp.AddGroupRef(var_MyObject1, "CentrePosition")
+        Dim var_CentrePositionRef As IGroupRef = New IGroupRef
+        var_CentrePositionRef.GroupName = "CentrePosition"
+        var_CentrePositionRef.AutoMakeCount = 1
+        var_CentrePositionRef.LowCountLimit = 1
+        var_CentrePositionRef.HighCountLimit = 1
+        m_intGrp.AddGroupRef(var_CentrePositionRef, "CentrePosition")
 
         Dim var_Item As IDataItemDef
 
@@ -120,7 +120,7 @@ Public Class SealingStripTempl
     ''' <summary>
     ''' Private, so Free is reachable only through _IDataGroupTemplate.
     ''' </summary>
-    Private Sub m_intGrp_Free() Implements _IDataGroupTemplate.Free
+    Private Sub Free() Implements _IDataGroupTemplate.Free
         m_intGrp.Free()
     End Sub
     Public Property ParentPackage() As _ITemplatePackage Implements _IDataGroupTemplate.ParentPackage

@@ -16,12 +16,12 @@ Public Class ShellTempl
         m_intGrp.GroupName = sName
 
         ' Two nozzles are made automatically, and the limits allow from two to three of them.
-        Dim var_MyObject3 As IGroupRef = New IGroupRef
-        var_MyObject3.GroupName = "Nozzle"
-        var_MyObject3.AutoMakeCount = 2
-        var_MyObject3.LowCountLimit = 2
-        var_MyObject3.HighCountLimit = 3
-        m_intGrp.AddGroupRef(var_MyObject3, "Nozzle")
+        Dim var_NozzleRef As IGroupRef = New IGroupRef
+        var_NozzleRef.GroupName = "Nozzle"
+        var_NozzleRef.AutoMakeCount = 2
+        var_NozzleRef.LowCountLimit = 2
+        var_NozzleRef.HighCountLimit = 3
+        m_intGrp.AddGroupRef(var_NozzleRef, "Nozzle")
 
         Dim var_Item As IDataItemDef
         Dim var_EnumList As IEnumerationList
@@ -147,7 +147,7 @@ Public Class ShellTempl
     ''' <summary>
     ''' Private, so Free is reachable only through _IDataGroupTemplate.
     ''' </summary>
-    Private Sub m_intGrp_Free() Implements _IDataGroupTemplate.Free
+    Private Sub Free() Implements _IDataGroupTemplate.Free
         m_intGrp.Free()
     End Sub
     Public Property ParentPackage() As _ITemplatePackage Implements _IDataGroupTemplate.ParentPackage

@@ -15,18 +15,18 @@ Public Class UTubeTempl
         With Me.m_intGrp
             .GroupName = sName
 
-            Dim grp As IGroupRef
+            Dim intGrpRef As IGroupRef
 
-            grp = New IGroupRef
-            grp.GroupName = "TubeLine"
+            intGrpRef = New IGroupRef
+            intGrpRef.GroupName = "TubeLine"
             ' AutoMakeCount, LowCountLimit and HighCountLimit are all 2. Two lines are made
             ' automatically, and the limits allow neither one nor three.
-            grp.AutoMakeCount = 2
-            grp.LowCountLimit = 2
-            grp.HighCountLimit = 2
+            intGrpRef.AutoMakeCount = 2
+            intGrpRef.LowCountLimit = 2
+            intGrpRef.HighCountLimit = 2
             ' This key is the name UTube.sb_ConnectSpecialRefs uses to find the tube lines.
             ' Changing one without the other breaks that lookup.
-            .AddGroupRef(grp, "TubeLine")
+            .AddGroupRef(intGrpRef, "TubeLine")
 
         End With
     End Sub
