@@ -285,7 +285,7 @@ Public Class BaffleSupportPlate
    End Sub
 
    Public Sub LoadXML(ByRef intElement As System.Xml.XmlElement) Implements _IDataObject.LoadXML
-      m_intSrcGroupobj.LoadXML(intElement)
+      m_intSrcGroupObj.LoadXML(intElement)
 
    End Sub
 
@@ -295,12 +295,12 @@ Public Class BaffleSupportPlate
    End Function
 
    Public Sub AddHandler_Renamed(ByVal intHandler As IGroupCallbackHandler, Optional ByVal bCheckForExisting As Boolean = False) Implements _IGroupCallbackSource.AddHandler_Renamed
-      m_intSrcGroupcbs.AddHandler_Renamed(intHandler, bCheckForExisting)
+      m_intSrcGroupCBS.AddHandler_Renamed(intHandler, bCheckForExisting)
 
    End Sub
 
    Public Sub RemoveHandler_Renamed(ByVal intHandler As IGroupCallbackHandler) Implements _IGroupCallbackSource.RemoveHandler_Renamed
-      m_intSrcGroupcbs.RemoveHandler_Renamed(intHandler)
+      m_intSrcGroupCBS.RemoveHandler_Renamed(intHandler)
 
    End Sub
 

@@ -217,8 +217,8 @@ Public Class BundleRunner
         Get
             Return m_intSrcGroupObj.ID
         End Get
-        Set(ByVal sKey As String)
-            m_intSrcGroupObj.ID = sKey
+        Set(ByVal Value As String)
+            m_intSrcGroupObj.ID = Value
         End Set
     End Property
 

@@ -8,18 +8,18 @@ Public Class DataSet
     Private ReadOnly m_objTemplatePacks As New ITemplatePackages
 
     Public Function LoadTemplate(ByVal sHandlerName As String, ByVal sTemplateName As String) As _ITemplatePackage
-        Dim m_objTempl As _ITemplatePackage
+        Dim intTempl As _ITemplatePackage
         Dim intPHandler As _ITemplatePackageHandler
 
         intPHandler = New TemplatePackageHandler
-        m_objTempl = intPHandler.MakeTemplatePackage(sTemplateName)
-        If Not m_objTempl Is Nothing Then m_objTempl.HandlerName = sHandlerName
+        intTempl = intPHandler.MakeTemplatePackage(sTemplateName)
+        If Not intTempl Is Nothing Then intTempl.HandlerName = sHandlerName
 
         ' Cached under the package's own TemplatePackageName. CreateDataGroup looks it up by the
         ' requested name, so the two must match for the cache to be used.
-        If Not m_objTempl Is Nothing Then m_objTemplatePacks.Add(m_objTempl, m_objTempl.TemplatePackageName)
+        If Not intTempl Is Nothing Then m_objTemplatePacks.Add(intTempl, intTempl.TemplatePackageName)
 
-        LoadTemplate = m_objTempl
+        LoadTemplate = intTempl
 
     End Function
 
@@ -27,28 +27,28 @@ Public Class DataSet
       ByVal sTemplatePackageName As String, Optional ByVal sTemplateHandler As String = Nothing) As _
       _IDataGroup
 
-        Dim m_intSrcGrp As _IDataGroup
-        Dim m_objTempl As _ITemplatePackage
+        Dim intSrcGrp As _IDataGroup
+        Dim intTempl As _ITemplatePackage
 
         ' sTemplateHandler only matters when the package is not yet loaded.
         If m_objTemplatePacks.Exists(sTemplatePackageName) Then
-            m_objTempl = m_objTemplatePacks.Item(sTemplatePackageName)
+            intTempl = m_objTemplatePacks.Item(sTemplatePackageName)
         Else
-            m_objTempl = LoadTemplate(sTemplateHandler, sTemplatePackageName)
+            intTempl = LoadTemplate(sTemplateHandler, sTemplatePackageName)
         End If
 
         'Create new data group
-        m_intSrcGrp = m_objTempl.CreateDataGroup(sGroupName)
+        intSrcGrp = intTempl.CreateDataGroup(sGroupName)
 
         'Set Group Links
-        m_intSrcGrp.ParentDataSet = Me
+        intSrcGrp.ParentDataSet = Me
 
         'Make Content from template
-        m_intSrcGrp.MakeFromTemplate(m_objTempl, sGroupName, "\" & sGroupID, True)
+        intSrcGrp.MakeFromTemplate(intTempl, sGroupName, "\" & sGroupID, True)
 
         'Add to DataSet
-        CreateDataGroup = m_intSrcGrp
-        m_objGroups.Add(m_intSrcGrp)
+        CreateDataGroup = intSrcGrp
+        m_objGroups.Add(intSrcGrp)
 
     End Function
 
@@ -58,16 +58,16 @@ Public Class DataSet
     Public Sub DeleteDataGroup(ByVal sID As String)
         'Delete Data Group from Current DataSet
 
-        Dim m_intSrcGrp As _IDataGroup
+        Dim intSrcGrp As _IDataGroup
 
         'First of all get the group
-        m_intSrcGrp = m_objGroups.Item(sID)
+        intSrcGrp = m_objGroups.Item(sID)
 
         'Then remove it's reference
         m_objGroups.Remove(sID)
 
         'Free the group body
-        m_intSrcGrp.Free()
+        intSrcGrp.Free()
 
     End Sub
 

@@ -14,9 +14,9 @@ Public Class GroupCBSourceHelper
         If Not bCheckForExisting Then
             m_colCallbackHandlers.Add(intHandler)
         Else
-            For Each intHandler1 In m_colCallbackHandlers
+            For Each intHndlr In m_colCallbackHandlers
                 ' Duplicates are detected by reference identity.
-                If intHandler1 Is intHandler Then Return
+                If intHndlr Is intHandler Then Return
             Next
             m_colCallbackHandlers.Add(intHandler)
         End If
@@ -26,8 +26,8 @@ Public Class GroupCBSourceHelper
         Dim iPos As Integer
 
         ' Only the first matching entry is removed. If the handler is absent, nothing changes.
-        For Each intHandler1 In m_colCallbackHandlers
-            If intHandler1 Is intHandler Then
+        For Each intHndlr In m_colCallbackHandlers
+            If intHndlr Is intHandler Then
                 m_colCallbackHandlers.RemoveAt(iPos)
                 ' Leaving the loop right after RemoveAt matters, because changing the list
                 ' invalidates the For Each enumerator.

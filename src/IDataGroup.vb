@@ -139,7 +139,7 @@ Public Class IDataGroup
         Dim sParts() As String
         Dim objSet As _IDataGroups
         Dim objGrp As _IDataGroup
-        Dim sRessid As String
+        Dim sRestID As String
         ' pass to the parent dataset
         If Left(sID, 1) = "\" Then
             FindObject = m_objParentDS.FindObject(sID)
@@ -154,7 +154,7 @@ Public Class IDataGroup
                 ' The path must not start with a backslash here. The first segment names a group
                 ' set, with any trailing "[]" removed. Example: "Line[]\3\Qty" selects set "Line",
                 ' then the group whose ID ends in "\3", then passes "Qty" down to that group.
-                sRessid = Mid(sID, InStr(1, sID, "\") + 1)
+                sRestID = Mid(sID, InStr(1, sID, "\") + 1)
                 ' multi group
                 If UBound(sParts) > 0 Then
                     ' find the group listed by the ID of this object
@@ -172,8 +172,8 @@ Public Class IDataGroup
                     If Not FindObject Is Nothing Then
                         ' make the resid
                         If UBound(sParts) > 1 Then
-                            sRessid = Mid(sRessid, InStr(1, sRessid, "\") + 1)
-                            FindObject = objGrp.FindObject(sRessid)
+                            sRestID = Mid(sRestID, InStr(1, sRestID, "\") + 1)
+                            FindObject = objGrp.FindObject(sRestID)
                         End If
                     End If
                 End If

@@ -371,13 +371,12 @@ Friend Class IDataItem
     Public Function MakeXMLContent(ByRef XMLDoc As Xml.XmlDocument) As Xml.XmlDocumentFragment Implements _IDataObject.MakeXMLContent
         Dim intXMLElem As Xml.XmlElement
         Dim vVal As Object 'Tuple
-        Dim i As IDataItemDef.eDataObjectType
+        Dim i As eDataSource
         'Step through each value, saving any valid tuples..
         Dim intFrag As XmlDocumentFragment
         'Step through each value, saving any valid tuples.
         intFrag = XMLDoc.CreateDocumentFragment
 
-        ' The loop index walks slot numbers 0 to 5 even though it is typed as a data type.
         For i = LBound(Me.m_vValue) To UBound(Me.m_vValue)
             vVal = Me.m_vValue(i)
 
@@ -385,9 +384,9 @@ Friend Class IDataItem
             If Not (IsNothing(vVal)) Then
                 intXMLElem = XMLDoc.CreateElement(m_intItemDef.ItemName)
 
-                ' Slot 1 (user) equals dotInteger, so user values are written without a source
-                ' attribute. On load, a missing source maps back to user.
-                If i <> IDataItemDef.eDataObjectType.dotInteger Then
+                ' User values are written without a source attribute. On load, a missing source
+                ' maps back to user.
+                If i <> eDataSource.dsUser Then
                     intXMLElem.SetAttribute("source", fn_sSrcName(i))
                 End If
                 Select Case m_intItemDef.DataType

@@ -27,8 +27,8 @@ Public Class IDataItemDef
             EnumerationList = m_intEnumList
         End Get
 
-        Set(ByVal vntDefaultVal As IEnumerationList)
-            m_intEnumList = vntDefaultVal
+        Set(ByVal Value As IEnumerationList)
+            m_intEnumList = Value
         End Set
     End Property
 

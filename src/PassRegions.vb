@@ -52,8 +52,8 @@ Public Class PassRegions
     ''' This is write-only. Assigning a new set redirects every member at once.
     ''' </summary>
     WriteOnly Property SourceGroupSet() As IDataGroups Implements _IDGSSpecialisation.SourceGroupSet
-        Set(ByVal objNewMember As IDataGroups)
-            m_objSrcSet = objNewMember
+        Set(ByVal intSet As IDataGroups)
+            m_objSrcSet = intSet
         End Set
     End Property
 

@@ -109,8 +109,8 @@ Public Class RearHead
                     Tag = m_objSrcGroup.Tag
                 End If
             End Get
-            Set(ByVal intVal As Object)
-                m_objSrcGroup.Tag = intVal
+            Set(ByVal Value As Object)
+                m_objSrcGroup.Tag = Value
             End Set
         End Property
     Public Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
