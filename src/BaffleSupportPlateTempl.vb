@@ -29,11 +29,11 @@ Public Class BaffleSupportPlateTempl
       intEnumList.Path = "BaffleCut"
       ' Numbering starts at 1 and each name has its own value; renumbering changes which name an
       ' already-set value maps to.
-      intEnumList.Add("bcNone", , 1)
-      intEnumList.Add("bcHorizontal", , 2)
-      intEnumList.Add("bcVertical", , 3)
-      intEnumList.Add("bcVerticalTop", , 4)
-      intEnumList.Add("bcVerticalBottom", , 5)
+      intEnumList.Add("bcNone", , CInt(ExchangerPackage.BaffleCut.bcNone))
+      intEnumList.Add("bcHorizontal", , CInt(ExchangerPackage.BaffleCut.bcHorizontal))
+      intEnumList.Add("bcVertical", , CInt(ExchangerPackage.BaffleCut.bcVertical))
+      intEnumList.Add("bcVerticalTop", , CInt(ExchangerPackage.BaffleCut.bcVerticalTop))
+      intEnumList.Add("bcVerticalBottom", , CInt(ExchangerPackage.BaffleCut.bcVerticalBottom))
 
       intDef = New IDataItemDef
       With intDef
@@ -65,12 +65,12 @@ Public Class BaffleSupportPlateTempl
       ' Path has the same name as the ExchangerPackage.BaffleType type that BaffleTypeValue
       ' returns.
       intEnumList.Path = "BaffleType"
-      intEnumList.Add("btSingleSeg", , 1)
-      intEnumList.Add("btDoubleSegInner", , 2)
-      intEnumList.Add("btDoubleSegOuter", , 3)
-      intEnumList.Add("btTripleSegInner", , 4)
-      intEnumList.Add("btTripleSegOuter", , 5)
-      intEnumList.Add("btTripleSegMiddle", , 6)
+      intEnumList.Add("btSingleSeg", , CInt(ExchangerPackage.BaffleType.btSingleSeg))
+      intEnumList.Add("btDoubleSegInner", , CInt(ExchangerPackage.BaffleType.btDoubleSegInner))
+      intEnumList.Add("btDoubleSegOuter", , CInt(ExchangerPackage.BaffleType.btDoubleSegOuter))
+      intEnumList.Add("btTripleSegInner", , CInt(ExchangerPackage.BaffleType.btTripleSegInner))
+      intEnumList.Add("btTripleSegOuter", , CInt(ExchangerPackage.BaffleType.btTripleSegOuter))
+      intEnumList.Add("btTripleSegMiddle", , CInt(ExchangerPackage.BaffleType.btTripleSegMiddle))
 
       intDef = New IDataItemDef
       With intDef

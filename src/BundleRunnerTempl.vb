@@ -29,8 +29,8 @@ Public Class BundleRunnerTempl
 
         intEnum = New IEnumerationList()
         intEnum.Path = "BundleRunnerType"
-        intEnum.Add("brtRectangular", "", 1)
-        intEnum.Add("brtCircular", "", 2)
+        intEnum.Add("brtRectangular", "", CInt(ExchangerPackage.BundleRunnerType.brtRectangular))
+        intEnum.Add("brtCircular", "", CInt(ExchangerPackage.BundleRunnerType.brtCircular))
 
         intNew = New IDataItemDef
         With intNew

@@ -23,11 +23,11 @@ Public Class FrontHeadTempl
         intList.Path = "FrontHeadType"
         ' Each entry pairs a name with the stored value. Values are 1 to 5 in list order and do
         ' not follow the letters.
-        intList.Add("hedtA", "", 1)
-        intList.Add("hedtB", "", 2)
-        intList.Add("hedtC", "", 3)
-        intList.Add("hedtN", "", 4)
-        intList.Add("hedtD", "", 5)
+        intList.Add("hedtA", "", CInt(ExchangerPackage.FrontHeadType.hedtA))
+        intList.Add("hedtB", "", CInt(ExchangerPackage.FrontHeadType.hedtB))
+        intList.Add("hedtC", "", CInt(ExchangerPackage.FrontHeadType.hedtC))
+        intList.Add("hedtN", "", CInt(ExchangerPackage.FrontHeadType.hedtN))
+        intList.Add("hedtD", "", CInt(ExchangerPackage.FrontHeadType.hedtD))
 
         intItm = New IDataItemDef
         With intItm

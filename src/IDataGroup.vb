@@ -263,7 +263,7 @@ Public Class IDataGroup
         ' 5, a request of 0 becomes 1 and 9 becomes 5. This clamp keeps DeleteSubGroup's
         ' lower-limit check from throwing.
         If iCount < objGrpDef.LowCountLimit Then iCount = objGrpDef.LowCountLimit
-        If objGrpDef.HighCountLimit <> -1 And iCount > objGrpDef.HighCountLimit Then iCount = objGrpDef.HighCountLimit
+        If objGrpDef.HighCountLimit <> IGroupRef.eGroupLim.glNoLim And iCount > objGrpDef.HighCountLimit Then iCount = objGrpDef.HighCountLimit
 
         ' now get the set
         If m_dctSubGroupSets.ContainsKey(sGroupName) Then
@@ -310,7 +310,7 @@ Public Class IDataGroup
 
         ' The set must already exist, or the dictionary lookup throws.
         objSet = CType(m_dctSubGroupSets(sGroupName), _IDataGroups)
-        CanCreateSubGroup = (objSet.Count < objRef.HighCountLimit) Or (objRef.HighCountLimit = -1)
+        CanCreateSubGroup = (objSet.Count < objRef.HighCountLimit) Or (objRef.HighCountLimit = IGroupRef.eGroupLim.glNoLim)
 
     End Function
 
@@ -331,9 +331,9 @@ Public Class IDataGroup
             objSet = m_intGrpTemplate.ParentPackage.CreateDataGroupSet(sGroupName)
             m_dctSubGroupSets.Add(sGroupName, objSet)
         End If
-        ' A HighCountLimit of -1 means no upper limit. The check runs before UniqueIndex is read,
+        ' A HighCountLimit of glNoLim means no upper limit. The check runs before UniqueIndex is read,
         ' so a rejected create uses up no index.
-        If objSet.Count >= objRef.HighCountLimit And objRef.HighCountLimit <> -1 Then
+        If objSet.Count >= objRef.HighCountLimit And objRef.HighCountLimit <> IGroupRef.eGroupLim.glNoLim Then
             Throw New Exception("Group limits exceeded")
         End If
         ' The ID is parent ID, group name, "[]" for non-solo groups, then the set's next unique

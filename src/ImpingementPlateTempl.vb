@@ -28,8 +28,8 @@ Public Class ImpingementPlateTempl
         Dim intENum As New IEnumerationList : intENum.Path = "ImpingementPlateType"
         ' No abbreviation is passed, so each text is also its key. IndexOfText returns 1 or 2 for
         ' these names.
-        intENum.Add("eitRectangular",, 1)
-        intENum.Add("eitCircular",, 2)
+        intENum.Add("eitRectangular",, CInt(ExchangerPackage.ImpingementPlateType.eitRectangular))
+        intENum.Add("eitCircular",, CInt(ExchangerPackage.ImpingementPlateType.eitCircular))
 
 
         intItem = New IDataItemDef

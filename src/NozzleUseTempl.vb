@@ -24,11 +24,11 @@ Public Class NozzleUseTempl
       ' ExchangerPackage.NozzleUseType, so these codes must match that type's members or they
       ' will map to the wrong member.
       intEnum.Path = "NozzleUseType"
-      intEnum.Add("Inlet", , 1)
-      intEnum.Add("Outlet", , 2)
-      intEnum.Add("Intermediate", , 3)
-      intEnum.Add("LiquidOutlet", , 4)
-      intEnum.Add("VapourOutlet", , 5)
+      intEnum.Add("Inlet", , CInt(ExchangerPackage.NozzleUseType.Inlet))
+      intEnum.Add("Outlet", , CInt(ExchangerPackage.NozzleUseType.Outlet))
+      intEnum.Add("Intermediate", , CInt(ExchangerPackage.NozzleUseType.Intermediate))
+      intEnum.Add("LiquidOutlet", , CInt(ExchangerPackage.NozzleUseType.LiquidOutlet))
+      intEnum.Add("VapourOutlet", , CInt(ExchangerPackage.NozzleUseType.VapourOutlet))
 
       'define each of our item specs. We can repeat the same ID, since
       'we will always define as a new alloc

@@ -22,14 +22,14 @@ Implements _IDataGroupTemplate
     intEnumList.Path = "RearHeadType"
     ' The third argument is the stored value, 1 to 8. RearHead.RearHeadTypeValue returns it as
     ' ExchangerPackage.RearHeadType.
-    intEnumList.Add("hedtL", , 1)
-    intEnumList.Add("hedtM", , 2)
-    intEnumList.Add("hedtN", , 3)
-    intEnumList.Add("hedtP", , 4)
-    intEnumList.Add("hedtS", , 5)
-    intEnumList.Add("hedtT", , 6)
-    intEnumList.Add("hedtU", , 7)
-    intEnumList.Add("hedtW", , 8)
+    intEnumList.Add("hedtL", , CInt(ExchangerPackage.RearHeadType.hedtL))
+    intEnumList.Add("hedtM", , CInt(ExchangerPackage.RearHeadType.hedtM))
+    intEnumList.Add("hedtN", , CInt(ExchangerPackage.RearHeadType.hedtN))
+    intEnumList.Add("hedtP", , CInt(ExchangerPackage.RearHeadType.hedtP))
+    intEnumList.Add("hedtS", , CInt(ExchangerPackage.RearHeadType.hedtS))
+    intEnumList.Add("hedtT", , CInt(ExchangerPackage.RearHeadType.hedtT))
+    intEnumList.Add("hedtU", , CInt(ExchangerPackage.RearHeadType.hedtU))
+    intEnumList.Add("hedtW", , CInt(ExchangerPackage.RearHeadType.hedtW))
     intItem = New IDataItemDef
     With intItem
       .ItemName = "RearHeadType"

@@ -52,16 +52,16 @@ Public Class ShellTempl
         var_EnumList = New IEnumerationList
         With var_EnumList
             .Path = "ShellType"
-            .Add("shltE", "", 1)
-            .Add("shltF", "", 2)
-            .Add("shltG", "", 3)
-            .Add("shltH", "", 4)
-            .Add("shltJ", "", 5)
-            .Add("shltK", "", 6)
-            .Add("shltX", "", 7)
-            .Add("shltI", "", 8)
-            .Add("shltD", "", 9)
-            .Add("shltM", "", 10)
+            .Add("shltE", "", CInt(ExchangerPackage.shellType.shltE))
+            .Add("shltF", "", CInt(ExchangerPackage.shellType.shltF))
+            .Add("shltG", "", CInt(ExchangerPackage.shellType.shltG))
+            .Add("shltH", "", CInt(ExchangerPackage.shellType.shltH))
+            .Add("shltJ", "", CInt(ExchangerPackage.shellType.shltJ))
+            .Add("shltK", "", CInt(ExchangerPackage.shellType.shltK))
+            .Add("shltX", "", CInt(ExchangerPackage.shellType.shltX))
+            .Add("shltI", "", CInt(ExchangerPackage.shellType.shltI))
+            .Add("shltD", "", CInt(ExchangerPackage.shellType.shltD))
+            .Add("shltM", "", CInt(ExchangerPackage.shellType.shltM))
         End With
 
         var_Item = New IDataItemDef

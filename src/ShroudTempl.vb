@@ -58,8 +58,8 @@ Public Class ShroudTempl
         objEL.Path = "ShroudType"
         ' Codes 1 and 2 are the values Shroud casts to ShroudType. Any other code is not in this
         ' list.
-        objEL.Add("estCircular", "", CObj(1))
-        objEL.Add("estPolygon", "", CObj(2))
+        objEL.Add("estCircular", "", CInt(ExchangerPackage.ShroudType.estCircular))
+        objEL.Add("estPolygon", "", CInt(ExchangerPackage.ShroudType.estPolygon))
         intItemDef = New IDataItemDef
         With intItemDef
             .ItemName = "ShroudType"

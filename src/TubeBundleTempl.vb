@@ -197,8 +197,8 @@ Public Class TubeBundleTempl
     
     ' Codes are given explicitly and run from 1 in the order added. A new entry needs the next
     ' unused number.
-    intEL.Add("Horizontal", , 1)
-    intEL.Add("Vertical", , 2)
+    intEL.Add("Horizontal", , CInt(ExchangerPackage.Orientation.Horizontal))
+    intEL.Add("Vertical", , CInt(ExchangerPackage.Orientation.Vertical))
     
     intItem = New IDataItemDef
     
@@ -277,9 +277,9 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "UTubeType"
     
-    intEL.Add("uttNotUTube", , 1)
-    intEL.Add("uttHorizontal", , 2)
-    intEL.Add("uttVertical", , 3)
+    intEL.Add("uttNotUTube", , CInt(ExchangerPackage.UTubeType.uttNotUTube))
+    intEL.Add("uttHorizontal", , CInt(ExchangerPackage.UTubeType.uttHorizontal))
+    intEL.Add("uttVertical", , CInt(ExchangerPackage.UTubeType.uttVertical))
     
     intItem = New IDataItemDef
     
@@ -298,9 +298,9 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "PassLayoutType"
     
-    intEL.Add("pltSingle", , 1)
-    intEL.Add("pltDouble", , 2)
-    intEL.Add("pltHBanded", , 3)
+    intEL.Add("pltSingle", , CInt(ExchangerPackage.PassLayoutType.pltSingle))
+    intEL.Add("pltDouble", , CInt(ExchangerPackage.PassLayoutType.pltDouble))
+    intEL.Add("pltHBanded", , CInt(ExchangerPackage.PassLayoutType.pltHBanded))
     
     intItem = New IDataItemDef
     
@@ -319,12 +319,12 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "BaffleConfiguration"
     
-    intEL.Add("bcSingleSegmented", , 1)
-    intEL.Add("bcDoubleSegmented", , 2)
-    intEL.Add("bcTripleSegmented", , 3)
-    intEL.Add("bcUnbaffled", , 4)
-    intEL.Add("bcRodBaffled", , 5)
-    intEL.Add("bcStripBaffled", , 6)
+    intEL.Add("bcSingleSegmented", , CInt(ExchangerPackage.baffleConfiguration.bcSingleSegmented))
+    intEL.Add("bcDoubleSegmented", , CInt(ExchangerPackage.baffleConfiguration.bcDoubleSegmented))
+    intEL.Add("bcTripleSegmented", , CInt(ExchangerPackage.baffleConfiguration.bcTripleSegmented))
+    intEL.Add("bcUnbaffled", , CInt(ExchangerPackage.baffleConfiguration.bcUnbaffled))
+    intEL.Add("bcRodBaffled", , CInt(ExchangerPackage.baffleConfiguration.bcRodBaffled))
+    intEL.Add("bcStripBaffled", , CInt(ExchangerPackage.baffleConfiguration.bcStripBaffled))
     
     intItem = New IDataItemDef
     
@@ -343,10 +343,10 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "TubeLayoutAngle"
     
-    intEL.Add("tla30", , 1)
-    intEL.Add("tla45", , 2)
-    intEL.Add("tla60", , 3)
-    intEL.Add("tla90", , 4)
+    intEL.Add("tla30", , CInt(ExchangerPackage.tubeLayoutAngle.tla30))
+    intEL.Add("tla45", , CInt(ExchangerPackage.tubeLayoutAngle.tla45))
+    intEL.Add("tla60", , CInt(ExchangerPackage.tubeLayoutAngle.tla60))
+    intEL.Add("tla90", , CInt(ExchangerPackage.tubeLayoutAngle.tla90))
     
     intItem = New IDataItemDef
     
@@ -379,9 +379,9 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "tubeAlignment"
     
-    intEL.Add("taFull", , 1)
-    intEL.Add("taNo", , 2)
-    intEL.Add("taPartial", , 3)
+    intEL.Add("taFull", , CInt(ExchangerPackage.tubeAlignment.taFull))
+    intEL.Add("taNo", , CInt(ExchangerPackage.tubeAlignment.taNo))
+    intEL.Add("taPartial", , CInt(ExchangerPackage.tubeAlignment.taPartial))
     
     intItem = New IDataItemDef
     
@@ -400,9 +400,9 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "LayoutSymmetry"
     
-    intEL.Add("lsCase1", , 1)
-    intEL.Add("lsCase2", , 2)
-    intEL.Add("lsNotEnforced", , 3)
+    intEL.Add("lsCase1", , CInt(ExchangerPackage.layoutSymmetry.lsCase1))
+    intEL.Add("lsCase2", , CInt(ExchangerPackage.layoutSymmetry.lsCase2))
+    intEL.Add("lsNotEnforced", , CInt(ExchangerPackage.layoutSymmetry.lsNotEnforced))
     
     intItem = New IDataItemDef
     
@@ -436,10 +436,10 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "TubeType"
     
-    intEL.Add("ttPlain", , 1)
-    intEL.Add("ttLowFin", , 2)
-    intEL.Add("ttLongFin", , 3)
-    intEL.Add("ttTwisted", , 4)
+    intEL.Add("ttPlain", , CInt(ExchangerPackage.tubeType.ttPlain))
+    intEL.Add("ttLowFin", , CInt(ExchangerPackage.tubeType.ttLowFin))
+    intEL.Add("ttLongFin", , CInt(ExchangerPackage.tubeType.ttLongFin))
+    intEL.Add("ttTwisted", , CInt(ExchangerPackage.tubeType.ttTwisted))
     
     intItem = New IDataItemDef
     
@@ -458,8 +458,8 @@ Public Class TubeBundleTempl
     intEL = New IEnumerationList
     intEL.Path = "Editable"
     
-    intEL.Add("edYes", , 1)
-    intEL.Add("edNo", , 2)
+    intEL.Add("edYes", , CInt(ExchangerPackage.Editable.edYes))
+    intEL.Add("edNo", , CInt(ExchangerPackage.Editable.edNo))
     
     intItem = New IDataItemDef
     

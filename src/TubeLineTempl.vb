@@ -73,10 +73,10 @@ Public Class TubeLineTempl
 		intList = New ATVInterfacesVB.IEnumerationList
 		With intList
 			.Path = "TubeLineType"
-			.Add("tlNormal", "", 1)
-			.Add("tlDummy", "", 2)
-			.Add("tlNormalDummyDummyNormal", "", 3)
-			.Add("tlImpingementRod", "", 4)
+			.Add("tlNormal", "", CInt(ExchangerPackage.TubeLineType.tlNormal))
+			.Add("tlDummy", "", CInt(ExchangerPackage.TubeLineType.tlDummy))
+			.Add("tlNormalDummyDummyNormal", "", CInt(ExchangerPackage.TubeLineType.tlNormalDummyDummyNormal))
+			.Add("tlImpingementRod", "", CInt(ExchangerPackage.TubeLineType.tlImpingementRod))
 		End With
 		
 		' The item has no default, so it starts unset until a type is chosen from the list above.
