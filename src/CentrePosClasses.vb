@@ -140,7 +140,7 @@ Public Class CentrePosition
 
     Public ReadOnly Property SubGroupList(ByVal sGroupName As Object) As _IDataGroups Implements _IDataGroup.SubGroupList
         Get
-            Return CType(Me.m_objSrcGroup.SubGroupList(sGroupName), _IDataGroups)
+            Return Me.m_objSrcGroup.SubGroupList(sGroupName)
         End Get
     End Property
 
@@ -343,7 +343,7 @@ Public Class CentrePositions
             '  following statements are equivalent--
             '      Set x = MyUnits(1)
             '      Set x = MyUnits.Item(1)
-            Item = CType(Me.m_objSrcSet.Item(vntIndexKey), _IDataGroup)
+            Item = Me.m_objSrcSet.Item(vntIndexKey)
         End Get
     End Property
 

@@ -18,11 +18,9 @@ Public Class DetunningBaffles
 	
 	Default Public ReadOnly Property DetunningBaffle_Item(ByVal vntIndexKey As Object) As DetunningBaffle
 		Get
-			Dim intItem As _IDataGroup
-			intItem = m_objSrcSet.Item(vntIndexKey)
 			' Gives Nothing when the stored group is not a DetunningBaffle. Item returns the same
 			' entry untyped.
-			DetunningBaffle_Item = TryCast(intItem, DetunningBaffle)
+			DetunningBaffle_Item = TryCast(m_objSrcSet.Item(vntIndexKey), DetunningBaffle)
 		End Get
 	End Property
 	

@@ -80,7 +80,7 @@ Public Class Exchanger
         Set(ByVal Value As _IDataGroup)
             ' A built group (Template set) fills the four typed sub-group references here; for
             ' an unbuilt group only MakeFromTemplate does, and Nothing leaves them as they were.
-            m_objSrcGroup = CType(Value, _IDataGroup)
+            m_objSrcGroup = Value
 
             ' These CType casts throw InvalidCastException unless the group also implements
             ' _IDataObject and _IGroupCallbackSource. Assigning Nothing passes through, and

@@ -165,10 +165,10 @@ Public Class HorizontalBSPlate
     ''' </summary>
     Public Property SourceGroup() As _IDataGroup Implements _IDGSpecialisation.SourceGroup
         Get
-            Return CType(m_objSrcGroup, _IDataGroup)
+            Return m_objSrcGroup
         End Get
         Set(value As _IDataGroup)
-            m_objSrcGroup = CType(value, _IDataGroup)
+            m_objSrcGroup = value
             ' CType raises InvalidCastException if the group lacks _IDataObject or
             ' _IGroupCallbackSource. Because of this, every non-Nothing group stored here supports
             ' both interfaces.

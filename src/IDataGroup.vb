@@ -194,7 +194,6 @@ Public Class IDataGroup
     ''' </summary>
     Public Sub MakeFromTemplate(ByVal intTempl As _ITemplatePackage, ByVal sGroupName As String, ByVal sID As String, ByVal bTopLevel As Boolean) Implements _IDataGroup.MakeFromTemplate
         Dim objTempl As _IDataGroupTemplate
-        Dim objObj As _IDataObject
         Dim objTmpItem As IDataItem
         Dim i As Short
         Dim ii As Short
@@ -218,12 +217,11 @@ Public Class IDataGroup
             ' base our instance on it
             objItmDef = objTempl.Item(i)
             objTmpItem = m_intGrpTemplate.ParentPackage.CreateDataItem(objItmDef)
-            objObj = objTmpItem
             objTmpItem.MakeFromDef(objItmDef, m_sID)
 
             objTmpItem.ParentGroup = Me
 
-            m_objDataItems.Add(objTmpItem, objObj.ObjectName)
+            m_objDataItems.Add(objTmpItem, objTmpItem.ObjectName)
 
         Next i
         ' now move down any group refs
@@ -408,9 +406,7 @@ Public Class IDataGroup
     End Sub
 
     Public Sub Free() Implements _IDataGroup.Free
-        Dim objSet As _IDataGroups
         Dim objGrp As _IDataGroup
-        Dim objItems As IDataItems
         Dim objItem As IDataItem
 
         ' Listeners are told before the callback helper is dropped. After Free, adding or removing
@@ -419,14 +415,12 @@ Public Class IDataGroup
         RaiseEvent FreeMe(Me)
         m_objCBHandler = Nothing
 
-        objSet = m_objSubGroups
         ' Free goes down the whole tree but leaves the sub-group collections filled.
-        For Each objGrp In objSet.Items
+        For Each objGrp In m_objSubGroups.Items
             objGrp.Free()
         Next
-        objItems = m_objDataItems
 
-        For Each objItem In objItems.Items
+        For Each objItem In m_objDataItems.Items
             objItem.Free()
         Next
 

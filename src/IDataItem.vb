@@ -213,8 +213,7 @@ Friend Class IDataItem
         Get
             ' Depends on the parent group being set. With no parent, the member access throws
             ' NullReferenceException.
-            Dim intIDO As _IDataObject = m_intParentGroup
-            Return intIDO.ContainerDataSet
+            Return m_intParentGroup.ContainerDataSet
         End Get
     End Property
 
@@ -241,8 +240,7 @@ Friend Class IDataItem
     ''' </summary>
     Public Property RootGroup() As _IDataGroup Implements _IDataObject.RootGroup
         Get
-            Dim intIDO As _IDataObject = m_intParentGroup
-            Return intIDO.RootGroup
+            Return m_intParentGroup.RootGroup
         End Get
         Set(ByVal Value As _IDataGroup)
 

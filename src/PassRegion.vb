@@ -234,7 +234,7 @@ Public Class PassRegion
 
     Property Template() As _IDataGroupTemplate Implements _IDataGroup.Template
         Get
-            Return CType(m_objSrcGroup.Template, _IDataGroupTemplate)
+            Return m_objSrcGroup.Template
         End Get
         Set(ByVal Value As _IDataGroupTemplate)
             m_objSrcGroup.Template = Value
@@ -243,34 +243,34 @@ Public Class PassRegion
 
     ReadOnly Property ContainerDataSet() As DataSet Implements _IDataObject.ContainerDataSet
         Get
-            Return CType(m_intSrcGroupObj, _IDataObject).ContainerDataSet
+            Return m_intSrcGroupObj.ContainerDataSet
         End Get
     End Property
 
     ReadOnly Property DisplayName() As String Implements _IDataObject.DisplayName
         Get
-            Return CType(m_intSrcGroupObj, _IDataObject).DisplayName
+            Return m_intSrcGroupObj.DisplayName
         End Get
     End Property
 
     Public Property ID() As String Implements _IDataObject.ID
         Get
-            Return CType(m_intSrcGroupObj, _IDataObject).ID
+            Return m_intSrcGroupObj.ID
         End Get
         Set(ByVal Value As String)
-            CType(m_intSrcGroupObj, _IDataObject).ID = Value
+            m_intSrcGroupObj.ID = Value
         End Set
     End Property
 
     ReadOnly Property ObjectName() As String Implements _IDataObject.ObjectName
         Get
-            Return CType(m_intSrcGroupObj, _IDataObject).ObjectName
+            Return m_intSrcGroupObj.ObjectName
         End Get
     End Property
 
     ReadOnly Property ObjectType() As IDataItemDef.eDataObjectType Implements _IDataObject.ObjectType
         Get
-            Return CType(m_intSrcGroupObj, _IDataObject).ObjectType
+            Return m_intSrcGroupObj.ObjectType
         End Get
     End Property
 

@@ -28,7 +28,7 @@ Public Class RectangularSection
 
     Public ReadOnly Property thickness() As _IDataItem
         Get
-            Return CType(m_var_thickness, _IDataItem)
+            Return m_var_thickness
         End Get
     End Property
 
@@ -46,7 +46,7 @@ Public Class RectangularSection
     End Property
     Public ReadOnly Property width() As _IDataItem
         Get
-            Return CType(m_var_width, _IDataItem)
+            Return m_var_width
         End Get
     End Property
 
@@ -60,7 +60,7 @@ Public Class RectangularSection
     End Property
     Public ReadOnly Property degreesFromVertical() As _IDataItem
         Get
-            Return CType(m_var_degreesFromVertical, _IDataItem)
+            Return m_var_degreesFromVertical
         End Get
     End Property
 

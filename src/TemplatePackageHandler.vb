@@ -7,7 +7,6 @@ Public Class TemplatePackageHandler
 
     Private Function MakeTemplatePackage(ByVal sPackageName As String) As _ITemplatePackage Implements _ITemplatePackageHandler.MakeTemplatePackage
 
-        Dim objContainer As New ExchangerPackage
         Dim intPack As _ITemplatePackage
         Dim intTempl As _IDataGroupTemplate
         intPack = New ExchangerPackage()

@@ -457,10 +457,10 @@ Public Class TubeBundle
         Get
             ' TryCast yields Nothing when the source group does not implement _IDataObject, and
             ' the member access then throws NullReferenceException instead of an invalid cast.
-            Return TryCast(CObj(Me.m_objSrcGroup), _IDataObject).RootGroup
+            Return TryCast(Me.m_objSrcGroup, _IDataObject).RootGroup
         End Get
         Set(ByVal Value As _IDataGroup)
-            TryCast(CObj(Me.m_objSrcGroup), _IDataObject).RootGroup = Value
+            TryCast(Me.m_objSrcGroup, _IDataObject).RootGroup = Value
         End Set
     End Property
 
@@ -484,10 +484,10 @@ Public Class TubeBundle
         Get
             ' Parent links are stored on the source group, so the parent of this wrapper is
             ' whatever the source group reports.
-            Return TryCast(CObj(Me.m_objSrcGroup), _IDataObject).ParentGroup
+            Return TryCast(Me.m_objSrcGroup, _IDataObject).ParentGroup
         End Get
         Set(ByVal Value As _IDataGroup)
-            TryCast(CObj(Me.m_objSrcGroup), _IDataObject).ParentGroup = Value
+            TryCast(Me.m_objSrcGroup, _IDataObject).ParentGroup = Value
         End Set
     End Property
 

@@ -111,24 +111,13 @@ Public Class clsGlobal
             ' instructions and entity references are dropped.
             Select Case intNode.NodeType
                 Case System.Xml.XmlNodeType.Element
-                    Dim intNewChild As System.Xml.XmlElement
-                    intNewChild = TransferElementToDoc(objTgtDoc, CType(intNode, System.Xml.XmlElement))
-                    ' Reassigning the loop variable does not affect the enumeration over the
-                    ' source children.
-                    intNode = CType(intNewChild, System.Xml.XmlNode)
-                    TransferElementToDoc.AppendChild(intNode)
+                    TransferElementToDoc.AppendChild(TransferElementToDoc(objTgtDoc, CType(intNode, System.Xml.XmlElement)))
                 Case System.Xml.XmlNodeType.Text
-                    Dim intTextNode As System.Xml.XmlText
-                    intTextNode = objTgtDoc.CreateTextNode(intNode.Value)
-                    TransferElementToDoc.AppendChild(intTextNode)
+                    TransferElementToDoc.AppendChild(objTgtDoc.CreateTextNode(intNode.Value))
                 Case System.Xml.XmlNodeType.CDATA
-                    Dim intCDataNode As System.Xml.XmlCDataSection
-                    intCDataNode = objTgtDoc.CreateCDataSection(intNode.Value)
-                    TransferElementToDoc.AppendChild(intCDataNode)
+                    TransferElementToDoc.AppendChild(objTgtDoc.CreateCDataSection(intNode.Value))
                 Case System.Xml.XmlNodeType.Comment
-                    Dim intComment As System.Xml.XmlComment
-                    intComment = objTgtDoc.CreateComment(intNode.Value)
-                    TransferElementToDoc.AppendChild(intComment)
+                    TransferElementToDoc.AppendChild(objTgtDoc.CreateComment(intNode.Value))
                 ' Attributes never appear in ChildNodes, so this case never matches. They are
                 ' copied in the loop below.
                 Case System.Xml.XmlNodeType.Attribute
