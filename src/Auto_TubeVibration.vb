@@ -198,18 +198,10 @@ Public Class TubeVibration
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Tag = m_objSrcGroup.Tag
-            Else
-                Tag = m_objSrcGroup.Tag
-            End If
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
-            If IsReference(Value) And Not TypeOf Value Is String Then
-                m_objSrcGroup.Tag = Value
-            Else
-                m_objSrcGroup.Tag = Value
-            End If
+            m_objSrcGroup.Tag = Value
         End Set
     End Property
 

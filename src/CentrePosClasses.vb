@@ -152,11 +152,7 @@ Public Class CentrePosition
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(Me.m_objSrcGroup.Tag) Then
-                Return CType(Me.m_objSrcGroup.Tag, Object)
-            Else
-                Return Me.m_objSrcGroup.Tag
-            End If
+            Return Me.m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             Me.m_objSrcGroup.Tag() = Value

@@ -83,11 +83,7 @@ Public Class RodLine
 	End Property
 	Property Tag As Object Implements _IDataGroup.Tag
 		Get
-			If IsReference(m_objSrcGroup.Tag) Then
-				Return m_objSrcGroup.Tag
-			Else
-				Return m_objSrcGroup.Tag
-			End If
+			Return m_objSrcGroup.Tag
 		End Get
 		Set(value As Object)
 			m_objSrcGroup.Tag = value

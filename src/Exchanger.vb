@@ -152,11 +152,7 @@ Public Class Exchanger
 
         Get
             ' Either branch returns the stored Tag object unchanged.
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return CType(m_objSrcGroup.Tag, Object)
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
 
         Set(ByVal Value As Object)

@@ -141,11 +141,7 @@ Public Class FrontHead
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return m_objSrcGroup.Tag
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(vTag As Object)
             m_objSrcGroup.Tag = vTag

@@ -227,11 +227,7 @@ Public Class HorizontalBSPlate
 
     Public Property Tag As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return CType(m_objSrcGroup.Tag, Object)
-            Else
-                Return CType(m_objSrcGroup.Tag, Object)
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(value As Object)
             m_objSrcGroup.Tag = value

@@ -107,19 +107,11 @@ Public Class IDataGroup
     Private m_vTag As Object
     Public Property Tag As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_vTag) Then
-                Tag = m_vTag
-            Else
-                Tag = m_vTag
-            End If
+            Tag = m_vTag
 
         End Get
         Set(ByVal value As Object)
-            If IsReference(value) And Not TypeOf value Is String Then
-                m_vTag = value
-            Else
-                m_vTag = value
-            End If
+            m_vTag = value
 
 
         End Set

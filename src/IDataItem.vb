@@ -67,19 +67,11 @@ Friend Class IDataItem
 
     Public Property Tag() As Object
         Get
-            If IsReference(m_vTag) Then
-                Return m_vTag
-            Else
-                Return m_vTag
-            End If
+            Return m_vTag
         End Get
         Set(ByVal Value As Object)
             'Store object or value as appropriate...
-            If IsReference(Value) And Not (TypeOf (Value) Is String) Then
-                m_vTag = Value
-            Else
-                m_vTag = Value
-            End If
+            m_vTag = Value
         End Set
     End Property
 

@@ -95,11 +95,7 @@ Public Class ImpingementRodLine
     End Property
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return m_objSrcGroup.Tag
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(ByVal Value)
             m_objSrcGroup.Tag = Value

@@ -150,11 +150,7 @@ Public Class Nozzle '--AutoSpDGS(append to class header)
 
     Public Property Tag() As Object Implements GDSIntfs._IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return (m_objSrcGroup.Tag)
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

@@ -103,11 +103,7 @@ Public Class RearHead
     End Property
     Public Property Tag() As Object Implements _IDataGroup.Tag
             Get
-                If IsReference(m_objSrcGroup.Tag) Then
-                    Tag = m_objSrcGroup.Tag
-                Else
-                    Tag = m_objSrcGroup.Tag
-                End If
+                Tag = m_objSrcGroup.Tag
             End Get
             Set(ByVal Value As Object)
                 m_objSrcGroup.Tag = Value

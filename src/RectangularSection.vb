@@ -150,11 +150,7 @@ Public Class RectangularSection
         'Mediate Tag access to source group
         'so that other object can reference this one...
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Tag = m_objSrcGroup.Tag
-            Else
-                Tag = m_objSrcGroup.Tag
-            End If
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

@@ -179,11 +179,7 @@ Public Class Region
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return DirectCast(m_objSrcGroup.Tag, Object)
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

@@ -98,11 +98,7 @@ Public Class SealingRodLine
     '
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(Me.m_objSrcGroup.Tag) Then
-                Tag = Me.m_objSrcGroup.Tag
-            Else
-                Tag = Me.m_objSrcGroup.Tag
-            End If
+            Tag = Me.m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             Me.m_objSrcGroup.Tag = Value

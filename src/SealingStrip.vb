@@ -169,11 +169,7 @@ Public Class SealingStrip
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Tag = m_objSrcGroup.Tag
-            Else
-                Tag = m_objSrcGroup.Tag
-            End If
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

@@ -186,11 +186,7 @@ Public Class Shroud
     ''<summary>Tag is used by specialisers for any purpose</summary>
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Tag = CType(m_objSrcGroup.Tag, Object)
-            Else
-                Tag = m_objSrcGroup.Tag
-            End If
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

@@ -182,7 +182,7 @@ Public Class SStripPeripheral
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then Tag = m_objSrcGroup.Tag Else Tag = m_objSrcGroup.Tag
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal RHS As Object)
             m_objSrcGroup.Tag = RHS

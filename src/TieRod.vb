@@ -108,11 +108,7 @@ Public Class TieRod
     End Property
     Public Property Tag() As Object Implements DataObjects._IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return m_objSrcGroup.Tag
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             m_objSrcGroup.Tag = Value

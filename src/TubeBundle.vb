@@ -508,11 +508,7 @@ Public Class TubeBundle
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(Me.m_objSrcGroup.Tag) Then
-                Return Me.m_objSrcGroup.Tag
-            Else
-                Return Me.m_objSrcGroup.Tag
-            End If
+            Return Me.m_objSrcGroup.Tag
         End Get
         Set(ByVal Value As Object)
             Me.m_objSrcGroup.Tag = Value

@@ -175,11 +175,7 @@ Public Class TubeLine
   
   Public Property Tag() As Object Implements _IDataGroup.Tag
     Get
-      If IsReference(m_objSrcGroup.Tag) Then
-        Return m_objSrcGroup.Tag
-      Else
-        Return m_objSrcGroup.Tag
-      End If
+      Return m_objSrcGroup.Tag
     End Get
     Set(ByVal Value As Object)
       m_objSrcGroup.Tag = Value

@@ -136,18 +136,10 @@ Public Class TubePlugged
 
     Public Property Tag() As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Tag = m_objSrcGroup.Tag
-            Else
-                Tag = m_objSrcGroup.Tag
-            End If
+            Tag = m_objSrcGroup.Tag
         End Get
         Set(ByVal objTag As Object)
-            If IsReference(objTag) And Not TypeOf objTag Is String Then
-                m_objSrcGroup.Tag = objTag
-            Else
-                m_objSrcGroup.Tag = objTag
-            End If
+            m_objSrcGroup.Tag = objTag
         End Set
     End Property
 

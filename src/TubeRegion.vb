@@ -184,11 +184,7 @@ Public Class TubeRegion
 
     Public Property Tag As Object Implements _IDataGroup.Tag
         Get
-            If IsReference(m_objSrcGroup.Tag) Then
-                Return m_objSrcGroup.Tag
-            Else
-                Return m_objSrcGroup.Tag
-            End If
+            Return m_objSrcGroup.Tag
         End Get
         Set(ByVal value As Object)
             m_objSrcGroup.Tag = value
