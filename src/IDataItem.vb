@@ -306,7 +306,6 @@ Friend Class IDataItem
         Dim vValue As Object
         Dim eSrc As eDataSource
         Dim intXMLEl As Xml.XmlElement
-        Dim sScreen As String
         ' Each matching child element carries one source. A later element for the same source
         ' overwrites an earlier one.
         colChildren = gobGlobals.getChildElementsByTagName(intElement, Me.m_intItemDef.ItemName, clsGlobal.eChildElementSearchMode.csmChildNodes)

@@ -11,7 +11,7 @@ Public Class RegionTempl
     ''' <summary>
     ''' Becomes the template's GroupName. The GroupName setter can replace it after construction.
     ''' </summary>
-    Private Shadows Const sName As String = "Region"
+    Private Const sName As String = "Region"
     Private m_intGrp As IDataGroupTemplate
 
     Private Sub Class_Initialize_Renamed()

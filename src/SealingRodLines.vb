@@ -52,11 +52,11 @@ Public Class SealingRodLines
     End Function
     '
     Public Function Exists(ByVal sKey As String) As Boolean Implements _IDataGroups.Exists
-        Exists = Me.m_objSrcSet.Exists((sKey))
+        Exists = Me.m_objSrcSet.Exists(sKey)
     End Function
     '
     Public Sub Remove(ByVal vntIndexKey As Object) Implements _IDataGroups.Remove
-        Me.m_objSrcSet.Remove((vntIndexKey))
+        Me.m_objSrcSet.Remove(vntIndexKey)
     End Sub
     '
 End Class

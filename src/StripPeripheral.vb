@@ -473,9 +473,7 @@ Public Class SStripPeripheralTempl
             .Units = " "
             .EnumerationList = Nothing
         End With
-        ' Parentheses turn each argument into an expression, so even a ByRef parameter cannot
-        ' reassign intItem.
-        m_intGrp.AddItem((intItem), ("setNumber"))
+        m_intGrp.AddItem(intItem, "setNumber")
 
         'The linear thickness part of the object size
         intItem = New IDataItemDef
@@ -486,7 +484,7 @@ Public Class SStripPeripheralTempl
             .Units = "m"
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem((intItem), ("thickness"))
+        m_intGrp.AddItem(intItem, "thickness")
 
         'the linear width part of the object size
         intItem = New IDataItemDef
@@ -497,7 +495,7 @@ Public Class SStripPeripheralTempl
             .Units = "m"
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem((intItem), ("width"))
+        m_intGrp.AddItem(intItem, "width")
 
         'the angle from vertical
         intItem = New IDataItemDef
@@ -508,7 +506,7 @@ Public Class SStripPeripheralTempl
             .Units = " "
             .EnumerationList = Nothing
         End With
-        m_intGrp.AddItem((intItem), ("degreesFromVertical"))
+        m_intGrp.AddItem(intItem, "degreesFromVertical")
 
     End Sub
 
